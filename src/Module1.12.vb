@@ -401,10 +401,18 @@ Partial Module Module1
             quot1len = k1len
             If disp = 1 Then Print_Int_array("Sqr_Int_array " & Str(test) & " cond " & Str(rem11) & " rem1  ", rem1, quot1len)
         Loop Until rem11 = 0 Or test = 10
-        Mul_Int_array(rem1, quot1len, rem1, quot1len, prod1, prod1len)
-        If disp = 1 Then Print_Int_array("Sqr_Int_array " & Str(test) & " p5 ", prod1, prod1len)
-        Sub_Int_array(pin, lin, prod1, prod1len, prest, lrest)
-        If disp = 1 Then Print_Int_array("Sqr_Int_array " & Str(test) & " prest", prest, lrest)
+        ' The steps can end one above the root: they swing between 11 and 12 for 143, and a
+        ' quotient of Div_int_array with a negative rest holds them at 10008 for 100160063. A
+        ' negative rest steps the root down by one.
+        ione(1) = 1
+        Do
+            Mul_Int_array(rem1, quot1len, rem1, quot1len, prod1, prod1len)
+            If disp = 1 Then Print_Int_array("Sqr_Int_array " & Str(test) & " p5 ", prod1, prod1len)
+            Sub_Int_array(pin, lin, prod1, prod1len, prest, lrest)
+            If disp = 1 Then Print_Int_array("Sqr_Int_array " & Str(test) & " prest", prest, lrest)
+            If prest(lrest) >= 0 Then Exit Do
+            Sub_Int_array(rem1, quot1len, ione, 1, rem1, quot1len)
+        Loop
         For i = 0 To quot1len
             out2(i) = rem1(i)
         Next i

@@ -224,7 +224,8 @@ nexpoo:
         Mod_Int_array(c, dprodo, n33, ln3, alpha, dbase)
         If rmax = 1 Then Array_Int_Asci(alpha, dbase, cbase)
         lc = lc + 1
-        If gamma(1) <> 0 Then GoTo nexpoo
+        ' The exponent left carries its sign on its top limb: go on while that limb is above zero.
+        If gamma(dexpo) > 0 Then GoTo nexpoo
 
         If rmax = 1 Then Print_Int_array("Modular_2_exp_Int_array " & Str(lc) & " result ", result, lresult)
         If rmax = 1 Then Print_Int_array("Modular_2_exp_Int_array " & Str(lc) & " n ", n33, ln3)
@@ -294,7 +295,8 @@ nexpoo:
         Mod_Int_array(c, dprodo, n33, ln3, alpha, dbase)
         If rmax = 1 Then Print_Int_array("Modular_10_exp_Int_array " & Str(lc) & " base ", alpha, dbase)
         lc = lc + 1
-        If gamma(1) <> 0 Then GoTo nexpoo
+        ' The exponent left carries its sign on its top limb: go on while that limb is above zero.
+        If gamma(dexpo) > 0 Then GoTo nexpoo
 
         If rmax = 1 Then Print_Int_array("Modular_10_exp_Int_array " & Str(lc) & " result ", result, lresult)
         If rmax = 1 Then Print_Int_array("Modular_10_exp_Int_array " & Str(lc) & " n ", n33, ln3)

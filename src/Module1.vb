@@ -248,14 +248,14 @@ Partial Module Module1
         ' The timer is restarted so the elapsed time covers only the search below.
         tstart = Timer
 
-        ' A loop count of "1" skips the search, leaving per, amin, p and q blank.
-        If Form1.Tloopcnt.Text = "1" Then
+        ' A loop count of 1 skips the search, leaving per, amin, p and q blank.
+        If Val(Form1.Tloopcnt.Text) = 1 Then
         Else
             Asci_Int_array(st08, istart, u6, indf, indi)
             If Tx = 2 Then Modular_2_exp_Int_array(u6, indf, u3, mlenp, u11, lstop, mm, indi) Else Modular_10_exp_Int_array(u6, indf, u3, mlenp, u11, lstop, mm, indi)
             Array_Int_Asci(u11, lstop, sstop)
             Form1.Tstop.Text = sstop
-            Modular_2_exp_Int_array(u5, tnn_end, u3, mlenp, u11, lstop, mm, indi)
+            If Tx = 2 Then Modular_2_exp_Int_array(u5, tnn_end, u3, mlenp, u11, lstop, mm, indi) Else Modular_10_exp_Int_array(u5, tnn_end, u3, mlenp, u11, lstop, mm, indi)
             Array_Int_Asci(u11, lstop, sstop)
             Sub_Int_array(u9, kl, u14, clo, u5, tnn_end)
             Array_Int_Asci(u5, tnn_end, st07)

@@ -669,9 +669,9 @@ page3:
         Form3.TBstate1.Text = Str(state1(1))
         If iprint = 1 Then
         End If
-        ' n1 = 1 with aa2 = 1 is the seed. Each later step multiplies by 10 through
+        ' n1 = 10 with aa2 = 1 is the seed 10^1. Each later step multiplies by 10 through
         ' Mul_C_Int_array and adds 1 to aa2.
-        n1(1) = 1
+        n1(1) = 10
         iloop = 1
         aa2 = 1
 
