@@ -104,6 +104,7 @@ Partial Module Module1
         Form1.ButtonStart.Visible = False
         MainPP()
         ione(1) = 1
+        lone = 1
         itwo(1) = 2
         GCD_array_test = 0
         GCD_array_test2 = 0
