@@ -774,6 +774,7 @@ page3:
         If iprint = 1 Then
         End If
 
+        ierr = stopreq
         Exit Sub
     End Sub
 
