@@ -4,6 +4,12 @@
 ''' </summary>
 Public Class JobTests
 
+    Friend Shared ReadOnly Property Monitor As Form3
+        Get
+            Return Global.WindowsApplication1.My.MyProject.Forms.Form3
+        End Get
+    End Property
+
     ''' <summary>Form1 shown (its Load sets digl and pow), with the given inputs typed in.</summary>
     Friend Shared Function Started(Optional pm1 As String = "1000", Optional pm2 As String = "2000",
                                    Optional prime As String = "1", Optional base As String = "2",
@@ -25,8 +31,90 @@ Public Class JobTests
     Public Sub Base2OneProcessFindsTheFactors()
         Dim f As Form1 = Started()
         f.ButtonStart.PerformClick()
-        Assert.Equal("2021027", f.Tnn.Text)
-        Assert.Equal("2003", f.Tp.Text)
-        Assert.Equal("1009", f.Tq.Text)
+        Assert.Equal({"2021027", "1506", "1421", "85", "1010514", "1009093", "2018261"},
+                     {f.Tnn.Text, f.Tpm.Text, f.Tsqrn.Text, f.Tacalc.Text, f.Tn12.Text, f.Tamax.Text, f.Tstop.Text})
+        Assert.Equal({"1009008", "85", "2003", "1009", "msec"},
+                     {f.Tper.Text, f.Tamin.Text, f.Tp.Text, f.Tq.Text, f.Lsec.Text})
+    End Sub
+
+    <Fact>
+    Public Sub PrimeOneMovesTheInputsToPrimesAndOtherValuesOnlyMakeThemOdd()
+        Dim f As Form1 = Started()
+        Dim shown As New List(Of String)
+        Dim record As EventHandler = Sub() shown.Add(f.Lmesg1.Text)
+        AddHandler f.Lmesg1.TextChanged, record
+        f.ButtonStart.PerformClick()
+        RemoveHandler f.Lmesg1.TextChanged, record
+        Assert.Equal({"1009", "2003"}, {f.Tpm1.Text, f.Tpm2.Text})
+        Assert.Equal({"Prime #1", "", "Prime #2", ""}, shown.ToArray())
+
+        f = Started(prime:="0")
+        f.ButtonStart.PerformClick()
+        Assert.Equal({"1001", "2001", "2003001", ""}, {f.Tpm1.Text, f.Tpm2.Text, f.Tnn.Text, f.Lmesg1.Text})
+    End Sub
+
+    <Fact>
+    Public Sub Base10OneProcessEndsInTheSameFactors()
+        Dim f As Form1 = Started(base:="10")
+        f.ButtonStart.PerformClick()
+        Assert.Equal({"1909314", "85", "2003", "1009"}, {f.Tstop.Text, f.Tamin.Text, f.Tp.Text, f.Tq.Text})
+    End Sub
+
+    ''' <summary>
+    ''' Shares 300, 50, 25, 25 start the slices at 1, 9001, 10501 and 11251, so worker 1 finds
+    ''' 8579; 100, 100, 25, 25 don't sum to 400 and leave equal slices at 1, 3001, 6001 and 9001, so
+    ''' worker 3 does. The second run restarts the BackgroundWorkers that the first run's Cancel
+    ''' ended.
+    ''' </summary>
+    <Theory>
+    <InlineData("300", "50", " 1")>
+    <InlineData("100", "100", " 3")>
+    Public Sub FourProcessesShareTheSearchByLoadsThatSumTo400(load1 As String, load2 As String, finder As String)
+        Dim f As Form1 = Started("100000", "200000", loops:="3000", nproc:="4")
+        Dim loads() As TextBox = {Monitor.TBload1, Monitor.TBload2, Monitor.TBload3, Monitor.TBload4}
+        Dim typed() As String = {load1, load2, "25", "25"}
+        For i As Integer = 0 To 3
+            loads(i).Text = typed(i)
+        Next
+        f.ButtonStart.PerformClick()
+        For Each load As TextBox In loads
+            load.Text = "100"
+        Next
+        Assert.Equal({"8579", "200003", "100003", finder}, {f.Tamin.Text, f.Tp.Text, f.Tq.Text, Monitor.Tprn_end.Text})
+    End Sub
+
+    <Theory>
+    <InlineData("2")>
+    <InlineData("10")>
+    Public Sub StopDuringARunLeavesTheResultsBlank(base As String)
+        Dim f As Form1 = Started(pm2:="2000000", base:=base)
+        Dim clock As New Timer With {.Interval = 300}
+        AddHandler clock.Tick, Sub()
+                                   clock.Stop()
+                                   f.ButtonEnd.PerformClick()
+                               End Sub
+        clock.Start()
+        f.ButtonStart.PerformClick()
+        Assert.Equal("2018003027", f.Tnn.Text)
+        Assert.Equal({"", "", "", "", "End"}, {f.Tper.Text, f.Tamin.Text, f.Tp.Text, f.Tq.Text, f.ButtonEnd.Text})
+    End Sub
+
+    <Fact>
+    Public Sub MonitorOpensAtTheRightAndShowsTheWorkersState()
+        Dim f As Form1 = Started()
+        f.ButtonStart.PerformClick()
+        Assert.Equal(New Drawing.Point(f.Location.X + f.Width, f.Location.Y), Monitor.Location)
+        Monitor.TBstate12.Text = ""
+        Monitor.TBx1.Text = ""
+        Monitor.MonitorButton.PerformClick()
+        Assert.Equal({" 5", "85", " 1", " 1"}, {Monitor.TBstate12.Text, Monitor.TBx1.Text, Monitor.Tprn_end.Text, Monitor.Tnp.Text})
+    End Sub
+
+    <Fact>
+    Public Sub LoopCountOneComputesTheValuesWithoutTheSearch()
+        Dim f As Form1 = Started(upd:="1", loops:="1")
+        f.ButtonStart.PerformClick()
+        Assert.Equal({"2021027", "1009093"}, {f.Tnn.Text, f.Tamax.Text})
+        Assert.Equal({"", "", "", "", ""}, {f.Tstop.Text, f.Tper.Text, f.Tamin.Text, f.Tp.Text, f.Tq.Text})
     End Sub
 End Class
