@@ -231,7 +231,7 @@ Module Module2
                         For i = 1 To iloop
                             accum(i) = lxval2 + accum(i) * 2
                             lxval2 = 0
-                            If accum(i) > pow Then
+                            If accum(i) >= pow Then
                                 accum(i) = accum(i) - pow
                                 lxval2 = 1
                             End If
@@ -844,7 +844,7 @@ page3:
                         For i = 1 To iloop
                             accum(i) = lxval2 + accum(i) * 2
                             lxval2 = 0
-                            If accum(i) > pow Then
+                            If accum(i) >= pow Then
                                 accum(i) = accum(i) - pow
                                 lxval2 = 1
                             End If
@@ -977,7 +977,7 @@ page1:
                         For i = 1 To iloop
                             accum(i) = lxval2 + accum(i) * 2
                             lxval2 = 0
-                            If accum(i) > pow Then
+                            If accum(i) >= pow Then
                                 accum(i) = accum(i) - pow
                                 lxval2 = 1
                             End If
@@ -1107,7 +1107,7 @@ page1:
                         For i = 1 To iloop
                             accum(i) = lxval2 + accum(i) * 2
                             lxval2 = 0
-                            If accum(i) > pow Then
+                            If accum(i) >= pow Then
                                 accum(i) = accum(i) - pow
                                 lxval2 = 1
                             End If

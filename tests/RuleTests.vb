@@ -33,11 +33,13 @@ Public Class RuleTests
     End Sub
 
     ''' <summary>11 and 13 met the swinging root, 1009 and 1013 a trace power with exponent -1
-    ''' that never ended, 10007 and 10009 the root held up by Div_int_array.</summary>
+    ''' that never ended, 10007 and 10009 the root held up by Div_int_array, 1000003 and 3000017
+    ''' a doubled word of exactly pow that was not carried.</summary>
     <Theory>
     <InlineData("11", "13")>
     <InlineData("1009", "1013")>
     <InlineData("10007", "10009")>
+    <InlineData("1000003", "3000017")>
     Public Sub CloseFactorsAreFound(q As String, p As String)
         Dim f As Form1 = JobTests.Started(q, p, prime:="0")
         f.ButtonStart.PerformClick()
