@@ -38,6 +38,10 @@ Module Module2
     Public ln_pp As Integer
     Public xval_pp(100) As Int64
     Public lxval_pp As Integer
+    ''' <summary>
+    ''' The run's base, 2 or 10, set by Geta_mod2_PP or Geta_mod10_PP for the workers' seed and step.
+    ''' </summary>
+    Public base_pp As Integer
     Public prn_end As Integer
     Public pr_end(npmax) As Integer
     Public N_upd As Integer
@@ -141,6 +145,7 @@ Module Module2
         Next i
         ln_pp = ln
         lxval_pp = lxval
+        base_pp = 2
 
         prn_end = 0
         updcycle = 0
@@ -322,7 +327,7 @@ page1:
         nnout(1) = aa2
         If iprint = 1 Then
         End If
-        ' This routine uses state2 as the done flag, while Geta_mod10_PP and Geta_mod2_PP_old use
+        ' This routine and Geta_mod10_PP use state2 as the done flag, while Geta_mod2_PP_old uses
         ' state1.
         state2(1) = 3
 
@@ -638,6 +643,7 @@ page3:
         Next i
         ln_pp = ln
         lxval_pp = lxval
+        base_pp = 10
 
         iloop2 = 0
 
@@ -664,7 +670,8 @@ page3:
             state1(i) = 1
             state2(i) = 0
         Next i
-        state1(1) = 2
+        state2(1) = 2
+        state1(1) = 0
         iOLC = Int(asize(1) / N_upd)
         Form3.TBstate1.Text = Str(state1(1))
         If iprint = 1 Then
@@ -745,19 +752,18 @@ page1:
         nnout(1) = aa2
         If iprint = 1 Then
         End If
-        ' The done flag here is state1, then 5 once all workers read 3. The other workers must
-        ' signal in state1 for this wait to end.
-        state1(1) = 3
+        ' The done flag here is state2, as in Geta_mod2_PP, then 5 once all workers read 3.
+        state2(1) = 3
 
         For lnn = 1 To np
 page3:
             System.Windows.Forms.Application.DoEvents()
-            If state1(lnn) <> 3 Then
+            If state2(lnn) <> 3 Then
                 GoTo page3
             End If
         Next lnn
 
-        state1(1) = 5
+        state2(1) = 5
 
         If prn_end = 1 Then aa(1) = aa_pp1(1)
         If prn_end = 2 Then aa(1) = aa_pp2(1)
@@ -780,8 +786,9 @@ page3:
 
 
     ''' <summary>
-    ''' Worker for the second slice. It reads only the shared copies xval_pp, n_pp, ln_pp and
-    ''' lxval_pp, so Geta_mod2_PP must have filled them, along with astr, asize and N_upd. It writes
+    ''' Worker for the second slice. It reads only the shared copies xval_pp, n_pp, ln_pp, lxval_pp
+    ''' and base_pp, so Geta_mod2_PP or Geta_mod10_PP must have filled them, along with astr, asize
+    ''' and N_upd. In base 10 it seeds and steps as Geta_mod10_PP does. It writes
     ''' only slot 2: nnout(2), aa_pp2 and laa_pp2, plus prn_end.
     ''' </summary>
     Sub Geta_mod2_PP_2()
@@ -828,16 +835,20 @@ page3:
                 Do
                     j0 = j0 + 1
                     ' Unlike worker 1, every cycle start, the first included, reseeds accum from
-                    ' n1 through Modular_2_exp_Int_array, because the start exponent astr(2) is
-                    ' not 1. Later cycles add np * loopcnt, e.g. 1001 becomes 5001 with four
-                    ' workers and loopcnt 1000.
+                    ' n1 through Modular_2_exp_Int_array (Modular_10_exp_Int_array in base 10),
+                    ' because the start exponent astr(2) is not 1. Later cycles add np * loopcnt,
+                    ' e.g. 1001 becomes 5001 with four workers and loopcnt 1000.
                     If iupd = 1 And 1 = j0 Then
                         If icycle > 1 Then
                             n1(1) = n1(1) + np * loopcnt
                         End If
                         aa2 = n1(1)
                         nnout(2) = aa2
-                        Modular_2_exp_Int_array(n1, ln1, n_pp, ln_pp, accum, iloop, iloop2, ierr)
+                        If base_pp = 10 Then Modular_10_exp_Int_array(n1, ln1, n_pp, ln_pp, accum, iloop, iloop2, ierr) Else Modular_2_exp_Int_array(n1, ln1, n_pp, ln_pp, accum, iloop, iloop2, ierr)
+                    ElseIf base_pp = 10 Then
+                        aa2 = aa2 + 1
+                        Mul_C_Int_array(accum, iloop, 10, accum, iloop)
+                        If iloop >= ln_pp Then Mod_Simple_Int_array(accum, iloop, n_pp, ln_pp, accum, iloop)
                     Else
                         aa2 = aa2 + 1
                         lxval2 = 0
@@ -970,7 +981,11 @@ page1:
                         End If
                         aa2 = n1(1)
                         nnout(3) = aa2
-                        Modular_2_exp_Int_array(n1, ln1, n_pp, ln_pp, accum, iloop, iloop2, ierr)
+                        If base_pp = 10 Then Modular_10_exp_Int_array(n1, ln1, n_pp, ln_pp, accum, iloop, iloop2, ierr) Else Modular_2_exp_Int_array(n1, ln1, n_pp, ln_pp, accum, iloop, iloop2, ierr)
+                    ElseIf base_pp = 10 Then
+                        aa2 = aa2 + 1
+                        Mul_C_Int_array(accum, iloop, 10, accum, iloop)
+                        If iloop >= ln_pp Then Mod_Simple_Int_array(accum, iloop, n_pp, ln_pp, accum, iloop)
                     Else
                         aa2 = aa2 + 1
                         lxval2 = 0
@@ -1100,7 +1115,11 @@ page1:
                         End If
                         aa2 = n1(1)
                         nnout(4) = aa2
-                        Modular_2_exp_Int_array(n1, ln1, n_pp, ln_pp, accum, iloop, iloop2, ierr)
+                        If base_pp = 10 Then Modular_10_exp_Int_array(n1, ln1, n_pp, ln_pp, accum, iloop, iloop2, ierr) Else Modular_2_exp_Int_array(n1, ln1, n_pp, ln_pp, accum, iloop, iloop2, ierr)
+                    ElseIf base_pp = 10 Then
+                        aa2 = aa2 + 1
+                        Mul_C_Int_array(accum, iloop, 10, accum, iloop)
+                        If iloop >= ln_pp Then Mod_Simple_Int_array(accum, iloop, n_pp, ln_pp, accum, iloop)
                     Else
                         aa2 = aa2 + 1
                         lxval2 = 0

@@ -63,14 +63,15 @@ Public Class JobTests
     ''' <summary>
     ''' Shares 300, 50, 25, 25 start the slices at 1, 9001, 10501 and 11251, so worker 1 finds
     ''' 8579; 100, 100, 25, 25 don't sum to 400 and leave equal slices at 1, 3001, 6001 and 9001, so
-    ''' worker 3 does. The second run restarts the BackgroundWorkers that the first run's Cancel
-    ''' ended.
+    ''' worker 3 does, in base 10 as in base 2. The second run restarts the BackgroundWorkers that
+    ''' the first run's Cancel ended.
     ''' </summary>
     <Theory>
-    <InlineData("300", "50", " 1")>
-    <InlineData("100", "100", " 3")>
-    Public Sub FourProcessesShareTheSearchByLoadsThatSumTo400(load1 As String, load2 As String, finder As String)
-        Dim f As Form1 = Started("100000", "200000", loops:="3000", nproc:="4")
+    <InlineData("300", "50", "2", " 1")>
+    <InlineData("100", "100", "2", " 3")>
+    <InlineData("100", "100", "10", " 3")>
+    Public Sub FourProcessesShareTheSearchByLoadsThatSumTo400(load1 As String, load2 As String, base As String, finder As String)
+        Dim f As Form1 = Started("100000", "200000", base:=base, loops:="3000", nproc:="4")
         Dim loads() As TextBox = {Monitor.TBload1, Monitor.TBload2, Monitor.TBload3, Monitor.TBload4}
         Dim typed() As String = {load1, load2, "25", "25"}
         For i As Integer = 0 To 3
