@@ -62,6 +62,8 @@ Module Module1
             If div1(1) > pow Then
                 Print_Int_array("Div_Int_array Err" + Str(k1) + " div1 ", _
                              div1, ldiv1)
+                in1(lin1) = in2
+                div1(ldiv1) = div2
                 Exit Sub
             End If
         End If
@@ -87,12 +89,14 @@ Module Module1
             End If
             Do
                 k1 = k1 + 1
+                ' A negative remainder has its sign on the top group only, so the lower groups take
+                ' that sign too.
                 If lline = 1 Then
                     r2 = outs(lline)
                 Else
                     r2 = outs(lline) * pow ^ (lline - 1) _
-                       + outs(lline - 1) * pow ^ (lline - 2) _
-                       + outs(lline - 2) * pow ^ (lline - 3)
+                       + Math.Sign(outs(lline)) * outs(lline - 1) * pow ^ (lline - 2) _
+                       + Math.Sign(outs(lline)) * outs(lline - 2) * pow ^ (lline - 3)
                 End If
                 ' The ratio of the leading parts, scaled down by pow^(ledet-1), estimates the
                 ' quotient group at position ledet.
@@ -131,10 +135,12 @@ Module Module1
                 End If
                 If printf = 1 Then
                 End If
-                ' A negative ratio means the remainder overshot, and that pass adds nothing to the
-                ' quotient.
+                ' A negative ratio means the remainder overshot, and that pass takes its estimate off
+                ' the quotient group, which may go below zero until the carry after the loop.
                 If lsig = 1 Then
                     outr(ledet) = outr(ledet) + Int(xq)
+                Else
+                    outr(ledet) = outr(ledet) - Int(xq)
                 End If
                 If printf = 1 Then
                     Array_Int_Asci(outr, lout, Ln_left)
@@ -152,6 +158,19 @@ Module Module1
                 End If
                 ledet = ledet - 1
             Loop Until Math.Abs(xa) < 1 Or ledet = 0
+            ' An estimate that overshot on the last pass leaves the remainder negative, with no
+            ' pass left to take it back: the quotient is lowered by one until the remainder is
+            ' no longer negative. Then groups below zero or at pow carry into the next group.
+            Do While outs(lline) < 0
+                outr(1) = outr(1) - 1
+                Add_Int_array(outs, lline, div1, ldiv1, outs, lline)
+            Loop
+            For k = 1 To lout - 1
+                xq = Int(outr(k) / pow)
+                outr(k) = outr(k) - xq * pow
+                outr(k + 1) = outr(k + 1) + xq
+            Next k
+            If lout > 1 And outr(lout) = 0 Then lout = lout - 1
         End If
         in1(lin1) = in2
         div1(ldiv1) = div2
@@ -165,9 +184,10 @@ Module Module1
             rest(k) = outs(k)
         Next k
         lrest = lline
-        ' Both the quotient and the remainder take the combined sign in their top group.
+        ' The quotient takes the combined sign in its top group and the remainder the dividend's,
+        ' so that quot * div1 + rest = in1.
         quot(lquot) = quot(lquot) * sign
-        rest(lrest) = rest(lrest) * sign
+        If in2 < 0 Then rest(lrest) = -rest(lrest)
         If printf = 1 Then
             Print_Int_array("Div_Int_array " + Str(lout) + " out1 ", _
                          outr, lout)

@@ -6,8 +6,8 @@ Partial Module Module1
 
     ''' <summary>
     ''' Divides in1 by div1, both base-pow digit arrays with the least significant digit at index 1.
-    ''' Only the fixed buffers' 100 digits are usable. A dividend shorter than the divisor sets only
-    ''' rest and lrest; quot and lquot are left untouched.
+    ''' Only the fixed buffers' 100 digits are usable. A dividend shorter than the divisor gives the
+    ''' quotient 0 and itself as the remainder.
     ''' </summary>
     Sub Div_int_array_old(ByVal in1() As Long, ByVal lin1 As Integer, ByVal div1() As Long, ByVal ldiv1 As Integer, ByVal quot() As Long, ByRef lquot As Integer, ByVal rest() As Long, ByRef lrest As Integer)
 
@@ -55,8 +55,8 @@ Partial Module Module1
                 rest(j) = in2(j)
             Next j
             lrest = nbe
-            out1(1) = 0
-            nb1 = 1
+            quot(1) = 0
+            lquot = 1
             Exit Sub
         ElseIf (nbe = 1) Then
             ' Floating estimates from the leading digits; their ratio approximates the whole
@@ -126,9 +126,16 @@ Partial Module Module1
                 If (ber = 1) Then
                     Print_Int_array("Div_Int_array " & Str(m1500) & " rest ", rest, lrest + 1)
                 End If
-                ' Re-estimate from the remainder's top two digits and correct the digit at merk.
-                dize1 = (rest(lrest) * pow ^ (lrest - 1) + _
-                        rest(lrest - 1) * pow ^ (lrest - 2))
+                ' Re-estimate from the remainder's top three digits, as for the divisor, so a
+                ' remainder equal to the divisor reads 1, and correct the digit at merk. The lower
+                ' digits take the sign kept on the top one.
+                If (lrest = 1) Then
+                    dize1 = rest(lrest)
+                Else
+                    dize1 = (rest(lrest) * pow ^ (lrest - 1) + _
+                            Sign(rest(lrest)) * rest(lrest - 1) * pow ^ (lrest - 2) + _
+                            Sign(rest(lrest)) * rest(lrest - 2) * pow ^ (lrest - 3))
+                End If
                 ergeb = dize1 / dize2
                 merk = merk - 1
 
@@ -151,10 +158,9 @@ Partial Module Module1
                     End If
                 Else
                     ' A negative remainder means the estimate was too high, so digits are lowered
-                    ' with a borrow from merk.
+                    ' with one borrow from merk, taken below along with Int(ergeb2).
                     If (merk > 1) Then
                         out1(merk - 1) = pow - Int(ergeb3)
-                        out1(merk) = out1(merk) - 1
                     End If
                     out1(merk) = out1(merk) - Int(ergeb2) - 1
                 End If
@@ -164,7 +170,7 @@ Partial Module Module1
         Mul_Int_array(div1, ldiv1, out1, nb1, p5, ergeb4)
         Sub_Int_array(in2, nbe, p5, ergeb4, rest, lrest)
         ' Rounding can still overshoot; step the quotient down until the remainder is no longer
-        ' negative.
+        ' negative (zero included).
         If (rest(lrest) < 0) Then
             m1510 = 0
             Do
@@ -186,7 +192,7 @@ Partial Module Module1
                 If (m1510 = 4) Then
                     ber = 1
                 End If
-            Loop Until (rest(lrest) > 0 Or m1510 = 30)
+            Loop Until (rest(lrest) >= 0 Or m1510 = 30)
         End If
 
         If (ber = 1) Then
@@ -196,6 +202,12 @@ Partial Module Module1
             Print_Int_array("Div_Int_array " & Str(lrest) & " rest ", rest, lrest)
         End If
 
+        ' Digits that the passes left at pow or above carry into the next digit.
+        For j = 1 To nb1 - 1
+            ib = Int(out1(j) / pow)
+            out1(j) = out1(j) - ib * pow
+            out1(j + 1) = out1(j + 1) + ib
+        Next j
         For j = 0 To nb1
             quot(j) = out1(j)
         Next j

@@ -101,9 +101,10 @@ Partial Module Module1
             End If
 
         Next r
-        ' Drops leading zero digits. If no digit is positive, c keeps the longer input length.
+        ' Drops leading zero digits. A zero result keeps one digit, so a zero that is squared and
+        ' reduced again does not grow a digit each time.
         For k = c + 1 To 1 Step -1
-            If (i3(k) > 0) Then
+            If (i3(k) > 0 Or k = 1) Then
                 c = k
 
                 Exit For
@@ -223,7 +224,7 @@ Partial Module Module1
         Next r
 
         For k = c + 1 To 1 Step -1
-            If (i3(k) > 0) Then
+            If (i3(k) > 0 Or k = 1) Then
                 c = k
 
                 Exit For
@@ -338,11 +339,18 @@ Partial Module Module1
 
         Next r
 
-        ' The length grows only when the final carry is positive. Unlike the other adders, there
-        ' is no scan for leading zeros here.
+        ' The length grows only when the final carry is positive, and leading zero digits are
+        ' dropped, as in the other adders, so the sign lands on a nonzero top digit.
         If (carry > 0) Then
             c = c + 1
         End If
+        For k = c To 1 Step -1
+            If (i3(k) > 0 Or k = 1) Then
+                c = k
+
+                Exit For
+            End If
+        Next k
         i3(c) = Math.Abs(i3(c)) * q
         If (ti = 1) Then
             Print_Int_array("Add_C_Int_array p3", i3, c + 1)

@@ -431,7 +431,7 @@ Partial Module Module1
 110:    Exit Sub
     End Sub
     '##################################################
-    Function GCD(ByVal a1, ByVal b1, ByVal lc, ByVal ierr)
+    Function GCD(ByVal a1, ByVal b1, ByVal lc, ByRef ierr)
         ' finds the GCD   of a1, b1
         ' lc is a counter used to prevent infinite loop 
         ' ier = 1 too many iterations more than 1000

@@ -77,9 +77,8 @@ Partial Module Module1
                     Call Array_Asci(b, d, s)
                     If Flag = 1 Then
                     End If
-                    ' A leading digit of 0 is taken as a zero divisor, so the current a is the
-                    ' result.
-                    If b(1) = 0 Then
+                    ' A top digit of 0 marks a zero divisor, so the current a is the result.
+                    If b(d) = 0 Then
                         For f = 1 To c
                             res(f) = a(f)
                         Next
@@ -223,7 +222,7 @@ Partial Module Module1
                     Call Array_Int_Asci(b, l, y)
                     If Flag = 1 Then
                     End If
-                    If b(1) = 0 Then
+                    If b(l) = 0 Then
                         For i = 1 To k
                             res(i) = a(i)
                         Next i

@@ -79,7 +79,9 @@ nexpoo:
         If rmax = 1 Then Print_array("Modular_exp_array " & Str(lc) & " expp3 ", gamma, dexpo)
         ' lc counts loop passes, one squaring of the base each, and is handed back to the caller.
         lc = lc + 1
-        If gamma(1) <> 0 Then GoTo nexpoo
+        ' The exponent left carries its sign on its top element: go on while that element is above
+        ' zero.
+        If gamma(dexpo) > 0 Then GoTo nexpoo
 
         If rmax = 1 Then Print_array("Modular_exp_array " & Str(lc) & " result ", result, lresult)
         If rmax = 1 Then Print_array("Modular_exp_array " & Str(lc) & " n ", n33, ln3)
@@ -156,7 +158,8 @@ nexpoo:
         If rmax = 1 Then Print_Int_array("Modular_exp_Int_array " & Str(lc) & " result ", result, lresult)
         If rmax = 1 Then Print_Int_array("Modular_exp_Int_array " & Str(lc) & " expp3 ", gamma, dexpo)
         lc = lc + 1
-        If gamma(1) <> 0 Then GoTo nexpoo
+        ' The exponent left carries its sign on its top limb: go on while that limb is above zero.
+        If gamma(dexpo) > 0 Then GoTo nexpoo
 
         If rmax = 1 Then Print_Int_array("Modular_exp_Int_array " & Str(lc) & " result ", result, lresult)
         If rmax = 1 Then Print_Int_array("Modular_exp_Int_array " & Str(lc) & " n ", n33, ln3)
@@ -316,7 +319,7 @@ nexpoo:
     End Sub
 
 
-    Public Function MODDP(b1, b2, nn, ierr)
+    Public Function MODDP(b1, b2, nn, ByRef ierr)
         '***********************************************************
         'c     ierr=1 ,  overflow
         'c     ierr=2, loss of accuracy
@@ -366,7 +369,7 @@ nexpoo:
             b3 = b1 * b2
             c4 = Int(b3 / b1)
 
-            If c4 <> b2 Then ierr = 1
+            If b1 <> 0 And c4 <> b2 Then ierr = 1
             c5 = Int(b3 / nn)
             dmod2 = MODL(b3, nn)
 

@@ -38,8 +38,10 @@ Partial Module Module1
 
         If ii = 1 Then
         End If
-        ' The loop only lowers the estimate, one at a time, and stops at the first product whose
-        ' difference p1 - n2*temp1 has a non-negative top group.
+        ' The loop moves the estimate one at a time, down while the difference p1 - n2*temp1 has a
+        ' negative top group and up while it is still n2 or more, as when the truncated groups of
+        ' an exact multiple make the estimate one short. A zero difference keeps its length with a
+        ' zero top group, and ends the loop.
         Do
 
             Mul_C_Int_array(n2, ln2, temp1, qt, lqt)
@@ -49,6 +51,8 @@ Partial Module Module1
 
             If qt1(lqt1) < 0 Then
                 temp1 = temp1 - 1
+            ElseIf qt1(lqt1) > 0 AndAlso Test_Int_array(qt1, lqt1, n2, ln2) >= 0 Then
+                temp1 = temp1 + 1
             Else
                 Exit Do
             End If
@@ -61,7 +65,7 @@ Partial Module Module1
 
     End Sub
 
-    Public Sub Mod_C_Int_array(ByVal a1() As Int64, ByVal dla1 As Integer, ByVal n2 As Int64, ByVal mod3 As Int64)
+    Public Sub Mod_C_Int_array(ByVal a1() As Int64, ByVal dla1 As Integer, ByVal n2 As Int64, ByRef mod3 As Int64)
         'a1 array positive ana a> =0
         'calculates a1 mod n2 puts result in mod3
         'ex.
@@ -88,11 +92,11 @@ Partial Module Module1
         'find n1 and n2 = n1*n2
 
         Dim rn, ch, a1 As Object
-        ' Fermat's method: start just above floor(sqrt(n)) and look for rn with rn*rn - n a
+        ' Fermat's method: start at the ceiling of sqrt(n) and look for rn with rn*rn - n a
         ' perfect square a1*a1, so n = (rn - a1)*(rn + a1). For n = 21, rn = 5 gives 25 - 21 = 4,
-        ' a1 = 2, so n1 = 3 and n2 = 7.
+        ' a1 = 2, so n1 = 3 and n2 = 7; for n = 49, rn = 7 gives a1 = 0, so n1 = n2 = 7.
         rn = Math.Sqrt(n)
-        rn = Int(rn)
+        rn = Math.Ceiling(rn) - 1
         lc = 0
         Do
             rn = rn + 1
@@ -309,7 +313,7 @@ Partial Module Module1
 
         ' Values below 1, including any fraction, become the single group 0.
         If fp1 >= 1 Then
-            alog = Int(Math.Log(fp1 * 1) / Math.Log(10) + 1)
+            alog = Int(Math.Log10(fp1 * 1) + 1)
             lin1 = Int((alog / digl) + 1)
         Else
             lin1 = 1
@@ -409,7 +413,7 @@ Partial Module Module1
         End If
 
         If tempin >= 1 Then
-            alog = Int(Math.Log(tempin) / Math.Log(10) + 1)
+            alog = Int(Math.Log10(tempin) + 1)
             lin1 = Int((alog / digl) + 0.5)
         Else
             lin1 = 1
@@ -512,8 +516,9 @@ Partial Module Module1
             p1(lp1) = -p1(lp1)
             signpl = -1
         End If
+        ' Math.Abs, not a second negation, so that p1 and p2 may be the same array.
         If varpl2 < 0 Then
-            p2(lp2) = -p2(lp2)
+            p2(lp2) = Math.Abs(p2(lp2))
             signpl = signpl * (-1)
         End If
         If vartemp = 1 Then
@@ -593,8 +598,9 @@ Partial Module Module1
             in1(lin1) = -in1(lin1)
             signpl = -1
         End If
+        ' Math.Abs, not a second negation, so that in1 and in2 may be the same array.
         If varpl2 < 0 Then
-            in2(lin2) = -in2(lin2)
+            in2(lin2) = Math.Abs(in2(lin2))
             signpl = signpl * (-1)
         End If
         If vartemp = 1 Then
@@ -645,11 +651,12 @@ Partial Module Module1
             Next j
         Next i
 
-        ' Only one leading zero group is trimmed, which is enough because the product of an
-        ' lin1-group and an lin2-group number has at least lin1 + lin2 - 1 groups.
-        If dum1(eea) = 0 Then
+        ' Leading zero groups are trimmed down to one group. One is enough for inputs with a
+        ' nonzero top group, as the product of an lin1-group and an lin2-group number has at least
+        ' lin1 + lin2 - 1 groups, but a quotient under way may still carry a zero top group.
+        Do While dum1(eea) = 0 And eea > 1
             eea = eea - 1
-        End If
+        Loop
 
         ' The sign goes back on the top group only, after the inputs' own signs have been
         ' restored.

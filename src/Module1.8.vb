@@ -23,13 +23,13 @@ Partial Module Module1
         t5 = p1(lp1)
         t6 = p2(lp2)
         ' The sign is kept on the top digit. Arrays pass by reference, so the caller sees the
-        ' digit made positive until it is put back below.
+        ' digit made positive until it is put back below; Math.Abs lets p1 and p2 be one array.
         If t5 < 0 Then
             p1(lp1) = -p1(lp1)
             sign = -1
         End If
         If t6 < 0 Then
-            p2(lp2) = -p2(lp2)
+            p2(lp2) = Math.Abs(p2(lp2))
             sign = sign * -1
         End If
 

@@ -20,8 +20,10 @@ Partial Module Module1
         lone = 1
 
         ReDim divq1(100), divqt(100), rest1(100)
+        ' Quotient digits start at 0, not Nothing, as the passes may set only some of them.
         For nn = 0 To lin1
             rest1(nn) = in1(nn)
+            divqt(nn) = 0
         Next
         'rest1 = dividend
         lpq = lin1
@@ -35,14 +37,14 @@ Partial Module Module1
         If tq = 1 Then Call Print_array("Div_array Start " & Str$(aa) & " div1 ", div1, ldiv1)
         If frontback_test = 1 AndAlso div1(1) > pow Then Call Print_array("Div_array Err" & Str$(aa) & " div1 ", div1, ldiv1) : Exit Sub
 
-        ' In this case only the remainder is filled; quot and lquot keep what was passed in.
+        ' In this case the quotient is 0 and the remainder is the dividend.
         If lpq < ldiv1 Then ' like 0x12345678/0xFFFFFFFF = 0
             For nn = 1 To lpq
                 rest(nn) = rest1(nn)
             Next
             lrest = lpq
-            divqt(1) = 0
-            ldivqt = 1
+            quot(1) = 0
+            lquot = 1
             Exit Sub
             'rest will eventually equal in
         End If
@@ -109,7 +111,13 @@ Partial Module Module1
             If tq = 1 Then Call Print_array("Div_array " & Str$(aa) & " p5 ", divq1, ldivq1)
             Sub_array(rest1, lpq, divq1, ldivq1, rest, lrest)
             If tq = 1 Then Call Print_array("Div_array " & Str$(aa) & " rest ", rest, lrest + 1)
-            dm1 = rest(lrest) * pow ^ (lrest - 1) + rest(lrest - 1) * pow ^ (lrest - 2)
+            ' Three digits, as for the divisor, so a remainder equal to the divisor reads 1; the
+            ' lower digits take the sign kept on the top one.
+            If lrest = 1 Then
+                dm1 = rest(lrest)
+            Else
+                dm1 = rest(lrest) * pow ^ (lrest - 1) + Math.Sign(rest(lrest)) * rest(lrest - 1) * pow ^ (lrest - 2) + Math.Sign(rest(lrest)) * rest(lrest - 2) * pow ^ (lrest - 3)
+            End If
             dm3 = dm1 / dm2
             lpos -= 1
             If dm3 < 0 Then neg_flag = -1 Else neg_flag = 1
@@ -122,10 +130,9 @@ Partial Module Module1
                 If lpos > 1 Then divqt(lpos - 1) = Int(x2 + 0.001)
             Else
                 ' On a negative estimate the lower digit borrows from the upper one: the lower
-                ' digit becomes pow - Int(x2) and the upper drops by one.
+                ' digit becomes pow - Int(x2) and the upper drops by Int(x_t) and the one borrow.
                 If lpos > 1 Then
                     divqt(lpos - 1) = pow - Int(x2)
-                    divqt(lpos) -= 1
                 End If
                 divqt(lpos) = divqt(lpos) - Int(x_t) - 1
             End If
@@ -141,7 +148,8 @@ quot_end_loop:
         Sub_array(rest1, lpq, divq1, ldivq1, rest, lrest)
 
         ' A negative remainder means the quotient is too large, so it is lowered by one and
-        ' rechecked, at most 30 times; from the fourth try on, tracing is switched on.
+        ' rechecked until the remainder is no longer negative, at most 30 times; from the fourth
+        ' try on, tracing is switched on.
         If rest(lrest) < 0 Then
 
             l = 0
@@ -154,12 +162,18 @@ quot_end_loop:
                 Sub_array(rest1, lpq, divq1, ldivq1, rest, lrest)
                 l = l + 1
                 If l = 4 Then tq = 1
-            Loop Until rest(lrest) > 0 Or l = 30
+            Loop Until rest(lrest) >= 0 Or l = 30
         End If
 
         If tq = 1 Then Call Print_array("Div_array " & Str$(ldivqt) & " out1 ", divqt, ldivqt)
         If tq = 1 Then Call Print_array("Div_array " & Str$(lrest) & " rest ", rest, lrest)
 
+        ' Digits that the passes left at pow or above carry into the next digit.
+        For nn = 1 To ldivqt - 1
+            l = Int(divqt(nn) / pow)
+            divqt(nn) = divqt(nn) - l * pow
+            divqt(nn + 1) = divqt(nn + 1) + l
+        Next
         For nn = 0 To ldivqt
             quot(nn) = divqt(nn)
         Next
