@@ -52,7 +52,7 @@ Partial Module Module1
     End Sub
 
     Public Sub Div_C_Int_array(ByVal in1() As Long, ByVal lin1 As Integer, ByVal div1 As Long, _
-                            ByVal quot() As Long, ByRef lquot As Integer, ByVal rest As Long)
+                            ByVal quot() As Long, ByRef lquot As Integer, ByRef rest As Long)
         'Divides an array by a constant  input in1 len lin1, output is  composed of quot and lquot rest is value
         Dim test, disp, i, lp4, lp3, p1 As Integer
         Dim i1 As Object
@@ -68,7 +68,8 @@ Partial Module Module1
         p1 = 0
         test = 0
         i1 = 0
-        ' Arrays are reference types, so this sign flip also changes the caller's in1.
+        ' Arrays are reference types, so this sign flip changes the caller's in1 until it is put
+        ' back once the digits are copied to p7. The sign goes on the quotient and the remainder.
         If in1(lin1) < 0 Then
             sign = -1
             disp = 1
@@ -88,8 +89,10 @@ Partial Module Module1
         For i = 0 To lin1
             p7(i) = in1(i)
         Next i
+        If p1 = 1 Then in1(lin1) = -in1(lin1)
         lp1 = lin1
-        lrem2 = lp1 - 1
+        ' The quotient has at most as many digits as the dividend.
+        lrem2 = lp1
         lp3 = lrem2
         If disp = 1 Then Print_Int_array("Div_C_Int_array Start " & Str(test) & " p1 ", p7, lp1)
         If disp = 1 Then
@@ -110,23 +113,22 @@ Partial Module Module1
         End If
         scalar = div1
         quo1 = prod / scalar
-        ' These three early exits set only local values, so quot and lquot keep what the caller
-        ' passed in.
+        ' These three early exits write the one-digit quotient and the remainder directly.
         If quo1 = 0 Then
-            div2(1) = 0
-            lrem2 = 1
+            quot(1) = 0
+            lquot = 1
             rest = 0
             Exit Sub
         End If
         If quo1 < 1 Then
-            div2(1) = 0
-            lrem2 = 1
-            rest = p7(1)
+            quot(1) = 0
+            lquot = 1
+            rest = p7(1) * sign
             Exit Sub
         End If
         If quo1 = 1 Then
-            div2(1) = 1
-            lrem2 = 1
+            quot(1) = sign
+            lquot = 1
             rest = 0
             Exit Sub
         End If
@@ -135,7 +137,7 @@ Partial Module Module1
         rem1 = quo1 / (pow ^ (lp3 - 1))
         If (rem1 < 1 And lp3 > 2) Then
             lp3 = lp3 - 1
-            rem1 = rem1 / (pow ^ (lp3 - 1))
+            rem1 = quo1 / (pow ^ (lp3 - 1))
         End If
         rem2 = (rem1 - Int(rem1)) * pow
         div2(lp3) = Int(rem1)
@@ -144,10 +146,6 @@ Partial Module Module1
             If disp = 1 Then
             End If
             If disp = 1 Then
-            End If
-            ' End stops the whole application, not just this routine.
-            If quo1 > 10 ^ 50 Then
-                End
             End If
             test = 0
             ' Each pass multiplies the quotient back, subtracts it from the input and estimates a
@@ -161,7 +159,7 @@ Partial Module Module1
                 If disp = 1 Then Print_Int_array("Div_C_Int_array " & Str(test) & " p5 ", p4, lp2)
                 Sub_Int_array(p7, lp1, p4, lp2, p8, lp4)
                 If disp = 1 Then Print_Int_array("Div_C_Int_array " & Str(test) & " rest ", p8, lp4 + 1)
-                sum1 = p8(lp4) * (pow ^ (lp4 - 1)) + p8(lp4 - 1) * (pow ^ (lp4 - 2))
+                sum1 = p8(lp4) * (pow ^ (lp4 - 1)) + Math.Sign(p8(lp4)) * p8(lp4 - 1) * (pow ^ (lp4 - 2))
                 scalar = div1
                 quo1 = sum1 / scalar
                 lp3 = lp3 - 1
@@ -181,10 +179,9 @@ Partial Module Module1
                     End If
                 Else
                     ' A negative correction borrows: the lower digit becomes pow minus the amount,
-                    ' and one is taken from the digit above.
+                    ' and one is taken from the digit above along with Int(rem1).
                     If (lp3 > 1) Then
                         div2(lp3 - 1) = pow - Int(rem2)
-                        div2(lp3) = div2(lp3) - 1
                     End If
 
                     div2(lp3) = div2(lp3) - Int(rem1) - 1
@@ -199,7 +196,7 @@ Partial Module Module1
         Mul_C_Int_array(div2, lrem2, div1, p4, lp2)
         Sub_Int_array(p7, lp1, p4, lp2, p8, lp4)
         ' A negative remainder means the quotient is too large. It is lowered by one until the
-        ' remainder turns positive, for at most 30 steps.
+        ' remainder is no longer negative, for at most 30 steps.
         If p8(lp4) < 0 Then
             i1 = 0
             Do
@@ -214,7 +211,7 @@ Partial Module Module1
                 If i1 = 4 Then
                     disp = 1
                 End If
-            Loop Until p8(lp4) > 0 Or i1 = 30
+            Loop Until p8(lp4) >= 0 Or i1 = 30
         End If
         rest = p8(1)
         If disp = 1 Then Print_Int_array("Div_C_Int_array " & Str(lrem2) & " out1 ", div2, lrem2)
@@ -235,11 +232,15 @@ Partial Module Module1
                 End If
             Next i
         End If
+        ' A top digit left at zero, when the top of in1 was below div1, is dropped.
+        If lrem2 > 1 And div2(lrem2) = 0 Then lrem2 = lrem2 - 1
         For i = 0 To lrem2
             quot(i) = div2(i)
         Next i
         lquot = lrem2
         If p1 = 1 Then
+            quot(lquot) = -quot(lquot)
+            rest = -rest
         End If
         If i1 > 4 Then
         End If
@@ -302,8 +303,6 @@ Partial Module Module1
             Mul_array(rem1, lquot1, rem1, lquot1, quot1, quot1len)
             If disp = 1 Then Print_array("Sqr_array " & Str(test) & " pin ", pin, lin)
             If disp = 1 Then Print_array("Sqr_array " & Str(test) & " p5  ", quot1, quot1len)
-            ' prest is taken before the step, so it belongs to the guess at the start of the final
-            ' pass.
             Sub_array(pin, lin, quot1, quot1len, prest, lrest)
             If disp = 1 Then Print_array("Sqr_array " & Str(test) & " prest", prest, lrest + 1)
             Div_array(pin, lin, rem1, lquot1, prod1, prod1len, rest1, rem1len)
@@ -313,6 +312,9 @@ Partial Module Module1
             Div_2_array(prod1, prod1len, rem1, lquot1, rest1, rem1len)
             If disp = 1 Then Print_array("Sqr_array " & Str(test) & " rem1  ", rem1, lquot1)
         Loop Until test > 4
+        ' The remainder is taken again for the root that is returned.
+        Mul_array(rem1, lquot1, rem1, lquot1, quot1, quot1len)
+        Sub_array(pin, lin, quot1, quot1len, prest, lrest)
         If disp = 1 Then Print_array("Sqr_array " & Str(lquot1) & " rem1 ", rem1, lquot1)
         If disp = 1 Then Print_array("Sqr_array " & Str(lrest) & " prest ", prest, lrest)
         For i = 0 To lquot1
@@ -351,10 +353,10 @@ Partial Module Module1
             Else
                 sumfp = pin(lin) * pow ^ (lin - 1) + pin(lin - 1) * pow ^ (lin - 2) + pin(lin - 2) * pow ^ (lin - 3)
             End If
-            ' A zero input writes only prest; out2 and lout2 are not written.
+            ' A zero input gives the root 0 with remainder 0.
             If sumfp = 0 Then
-                prod2(1) = 0
-                k1len = 1
+                out2(1) = 0
+                lout2 = 1
                 prest(1) = 0
                 lrest = 1
                 Exit Sub

@@ -227,12 +227,13 @@ Partial Module Module1
             End If
             ss = Test_array(xr, lr, xval, lxval)
         Loop Until ss = 0 Or I2 > acalc + 1
-        If I2 > acalc + 5 Then End
+        ' Bound passed with no match: aa and laa keep what the caller passed in.
+        If I2 > acalc + 1 Then Exit Sub
         aa(1) = I2
         laa = 1
         ' Split I2 into base-pow blocks. For example, pow = 10000 and I2 = 25003 give aa(2) = 2
         ' and aa(1) = 5003. aa is an array, so these writes reach the caller despite ByVal.
-        If aa(1) > pow Then
+        If aa(1) >= pow Then
             aa(2) = Int(I2 / pow)
             aa(1) = I2 - aa(2) * pow
             laa = 2
@@ -277,7 +278,7 @@ Partial Module Module1
                     xr(k) = k0 + xr(k) * 2 : k0 = 0
                     ' Carry into the next block. A carry out of the top block adds a new block
                     ' holding 1.
-                    If xr(k) > pow Then
+                    If xr(k) >= pow Then
                         xr(k) = xr(k) - pow : k0 = 1
                     End If
                 Next
@@ -305,12 +306,12 @@ Partial Module Module1
                     lr = j
                     Do
                         ' A low block whose parity differs from l2 cannot match xval, so keep
-                        ' doubling without the full compare.
+                        ' doubling without the full compare, up to the same bound as the search.
                         If xr(1) Mod 2 <> l2 Then
                             i2 = i2 + 1 : k0 = 0
                             For k = 1 To lr
                                 xr(k) = k0 + xr(k) * 2 : k0 = 0
-                                If xr(k) > pow Then
+                                If xr(k) >= pow Then
                                     xr(k) = xr(k) - pow : k0 = 1
                                 End If
                             Next
@@ -333,7 +334,7 @@ Partial Module Module1
                                 lr = j
                             End If
                         End If
-                    Loop While xr(1) Mod 2 <> l2
+                    Loop While xr(1) Mod 2 <> l2 And i2 <= acalc + 1
                 End If
                 ss = Test_Int_Simple_array(xr, lr, xval, lxval)
                 If Ierr3 = 1 Then Call Array_Int_Asci(xr, lr, atempstring)
@@ -341,7 +342,7 @@ Partial Module Module1
             ' Bound passed. aa and laa keep what the caller passed in, and ierr is not set.
             If i2 > acalc + 1 Then Exit Sub
             aa(1) = i2 : laa = 1
-            If aa(1) > pow Then
+            If aa(1) >= pow Then
                 aa(2) = Int(i2 / pow)
                 aa(1) = i2 - aa(2) * pow
                 laa = 2

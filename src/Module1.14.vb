@@ -37,7 +37,7 @@ Partial Module Module1
                     ' Each digit is doubled and the carry is added. With pow = 10000, a digit of
                     ' 6000 becomes 2000 and carries 1.
                     c(lr) = j + c(lr) * 2 : j = 0
-                    If c(lr) > pow Then c(lr) = c(lr) - pow : j = 1
+                    If c(lr) >= pow Then c(lr) = c(lr) - pow : j = 1
                 Next lr
                 If j = 1 Then i = i + 1 : c(i) = 1
                 t2 = Test_Int_Simple_array(c, i, e, ln)
@@ -58,12 +58,13 @@ Partial Module Module1
                     i = t1
                     Do
                         ' After a subtraction, a value whose lowest digit differs in parity from
-                        ' xval(1) is doubled again without being compared to xval.
+                        ' xval(1) is doubled again without being compared to xval, up to the same
+                        ' bound as the search.
                         If (c(1) Mod 2) <> imod Then
                             lambd = lambd + 1 : j = 0
                             For lr = 1 To i
                                 c(lr) = j + c(lr) * 2 : j = 0
-                                If c(lr) > pow Then c(lr) = c(lr) - pow : j = 1
+                                If c(lr) >= pow Then c(lr) = c(lr) - pow : j = 1
                             Next lr
                             If j = 1 Then i = i + 1 : c(i) = 1
                             t2 = Test_Int_Simple_array(c, i, e, ln)
@@ -79,7 +80,7 @@ Partial Module Module1
                                 i = t1
                             End If
                         End If
-                    Loop While (c(1) Mod 2) <> imod
+                    Loop While (c(1) Mod 2) <> imod And lambd <= acalc + 1
                 End If
                 t2 = Test_Int_Simple_array(c, i, p1, lxval)
                 If ZZ = 1 Then Array_Int_Asci(c, i, s)
@@ -92,7 +93,7 @@ Partial Module Module1
             aa(1) = lambd : laa = 1
             ' lambd is split into two base-pow digits. With pow = 10000, lambd = 23456 gives aa(2)
             ' = 2 and aa(1) = 3456.
-            If aa(1) > pow Then
+            If aa(1) >= pow Then
                 aa(2) = Int(lambd / pow) : aa(1) = lambd - aa(2) * pow : laa = 2
             End If
         Next ic
@@ -140,8 +141,9 @@ Partial Module Module1
             xfrac = x / 1.0E+10
             c = Str(Int(xfrac))
             x = x - Int(xfrac) * 1.0E+10
-            sfrac = LTrim(Str(Int(x)))
+            sfrac = Format(Int(x), "0000000000")
             c = c + sfrac
+            imz = Len(c)
         Else
             c = Str(Int(x))
             imz = Len(c)
@@ -155,7 +157,9 @@ Partial Module Module1
             x = x - Int(x)
             weight = 10 ^ n1
             x = x * weight
-            sfrac = Int(x)
+            ' The small offset keeps 4.99999999999998, left of 3.05 by the subtraction, from
+            ' truncating to 4.
+            sfrac = Int(x + 0.000001)
             n2 = Len(sfrac)
             If n2 < n1 Then
                 sfrac = Mid$(sloc, 1, n1 - n2) + sfrac
