@@ -62,7 +62,7 @@ Module Module2
         Dim i As Int64
         Dim j, xn As Integer
 
-        ' np is 1 before Assign, so Assign starts only workers 2 to xn. xn must not exceed npmax,
+        ' np is 1 before Assign, so Assign starts only workers 2 to xn. xn is held to npmax,
         ' because state1, state2 and the other per-worker arrays are indexed up to np.
         np = 1
         Dim ipp As Integer = 1
@@ -82,6 +82,7 @@ Module Module2
         Form3.TNproc.Text = Form1.TNproc.Text
         Form3.Ttest.Text = Form1.Ttest.Text
         xn = Val(Form3.TNproc.Text)
+        If xn > npmax Then xn = npmax
         N_upd = Val(Form1.TN_upd.Text)
         N_upd0 = N_upd
         ' N_upd 0 becomes 1 because loopcnt and asize are divided by it. N_upd0 keeps the entered
@@ -195,6 +196,7 @@ Module Module2
         aa2 = 1
 
         lxndum = 1
+        xndum(1) = astr(1)
         For icycle = 1 To cnt2_max
             updcycle = icycle
             For iupd = 1 To N_upd
@@ -217,8 +219,8 @@ Module Module2
                         If icycle > 1 Then
                             ' In every cycle after the first, worker 1 jumps its start exponent by
                             ' np * loopcnt, the width of one full round over all workers. xndum
-                            ' starts at zero, so cycle 2 begins at np * loopcnt, e.g. 4000 with
-                            ' four workers and loopcnt 1000. That exponent goes to
+                            ' starts at astr(1) = 1, so cycle 2 begins at np * loopcnt + 1, e.g.
+                            ' 4001 with four workers and loopcnt 1000. That exponent goes to
                             ' Modular_2_exp_Int_array together with accum and iloop, and the
                             ' doubling below continues from there.
                             xndum(1) = xndum(1) + np * loopcnt
@@ -312,9 +314,10 @@ Module Module2
                 Loop
             Next iupd
         Next icycle
+        ' All cnt2_max cycles ran out without a match: worker 1 claims nothing, and unless another
+        ' worker finds the exponent, prn_end stays 0 and ierr reports the failure.
+        GoTo page1
 
-' This point is also reached when all cnt2_max cycles run out. In that case the last aa2 tried is
-' stored as worker 1's result with prn_end = 1.
 page0:
         For i = 1 To np
             pr_end(i) = 1
@@ -362,6 +365,7 @@ page3:
         Form3.Monitor()
 
         ierr = stopreq
+        If prn_end = 0 Then ierr = 1
         Exit Sub
     End Sub
 
@@ -430,6 +434,7 @@ page3:
         aa2 = 1
 
         lxndum = 1
+        xndum(1) = astr(1)
         For icycle = 1 To cnt2_max
 
             For iupd = 1 To N_upd
@@ -455,11 +460,13 @@ page3:
                     Else
                         aa2 = aa2 + 1
                         lxval2 = 0
-                        ' lxn1 is how many words accum is short of xval, capped at 8. While accum
-                        ' has fewer words it cannot equal xval, so it is multiplied by 8^lxn1 and
-                        ' the exponent moves 3 * lxn1 in total: 1 above plus 3 * lxn1 - 1 below.
-                        ' For example lxn1 = 2 multiplies by 64 and adds 6 to aa2.
-                        lxn1 = lxval - iloop
+                        ' lxn1 is how many words accum is short of xval, less one, capped at 8.
+                        ' 8^lxn1 is below pow^lxn1, so multiplying by it cannot yet bring accum to
+                        ' the word count of xval, and no skipped exponent could have matched; one
+                        ' word short, single doublings are taken. The exponent moves 3 * lxn1 in
+                        ' total: 1 above plus 3 * lxn1 - 1 below. For example lxn1 = 2 multiplies by
+                        ' 64 and adds 6 to aa2.
+                        lxn1 = lxval - iloop - 1
                         If lxn1 > 8 Then lxn1 = 8
                         If iprint = 1 And iloop < 6 Then
                             Array_Int_Asci(accum, iloop, accumst)
@@ -571,12 +578,15 @@ page3:
                 Loop
             Next iupd
         Next icycle
+        ' All cycles ran out: no match to claim.
+        itest = 1
 
 page0:
         nnout(1) = aa2
-        ' page0 is reached both on a match and when another worker set prn_end. The itest = 0
-        ' guard keeps worker 1 from claiming a result it did not find.
-        If itest = 0 Then
+        ' page0 is reached on a match, when another worker set prn_end, and when the cycles run
+        ' out. itest, which the word-count check can leave at 0, and prn_end keep worker 1 from
+        ' claiming a result it did not find.
+        If itest = 0 And prn_end = 0 Then
             For i = 1 To np
                 pr_end(i) = 1
             Next i
@@ -623,7 +633,7 @@ page3:
         Dim n1(100) As Int64
         Dim accum(100) As Int64
         Dim xndum(100) As Int64
-        Dim xn1(100) As Int64
+        Dim xn1(100), xa1(100) As Int64
         Dim iloop, iloop2, lxndum, xln, ix, itest, iprint As Integer
         Dim xnstr, nstr, xn1str As String
         Dim lnn, icycle, iupd As Integer
@@ -683,6 +693,7 @@ page3:
         aa2 = 1
 
         lxndum = 1
+        xndum(1) = astr(1)
         For icycle = 1 To cnt2_max
             For iupd = 1 To N_upd
                 upd_p1 = iupd
@@ -715,9 +726,9 @@ page3:
                         If iprint = 1 AndAlso ((aa2 > acalc - 10 And aa2 < acalc + 3) Or (j0 < 3) Or (j0 > loopcnt - 3) Or (aa2 < 40)) Then
                             Array_Int_Asci(n1, iloop, nstr)
 
-                            xndum(1) = aa2
-                            lxndum = 1
-                            Modular_10_exp_Int_array(xndum, lxndum, n, ln, xn1, xln, iloop2, ierr)
+                            ' xa1, not xndum, which holds the cycle start.
+                            xa1(1) = aa2
+                            Modular_10_exp_Int_array(xa1, lxndum, n, ln, xn1, xln, iloop2, ierr)
                             Array_Int_Asci(xn1, xln, xn1str)
 
                         End If
@@ -725,9 +736,8 @@ page3:
                         If iprint = 2 AndAlso aa2 > acalc - 50 Then
                             Array_Int_Asci(n1, iloop, nstr)
 
-                            xndum(1) = aa2
-                            lxndum = 1
-                            Modular_10_exp_Int_array(xndum, lxndum, n, ln, xn1, xln, iloop2, ierr)
+                            xa1(1) = aa2
+                            Modular_10_exp_Int_array(xa1, lxndum, n, ln, xn1, xln, iloop2, ierr)
                             Array_Int_Asci(xn1, xln, xn1str)
                         End If
 
@@ -739,6 +749,8 @@ page3:
                 Loop
             Next iupd
         Next icycle
+        ' As in Geta_mod2_PP, running out of cycles claims nothing.
+        GoTo page1
 
 page0:
         For i = 1 To np
@@ -781,6 +793,7 @@ page3:
         End If
 
         ierr = stopreq
+        If prn_end = 0 Then ierr = 1
         Exit Sub
     End Sub
 
@@ -914,15 +927,15 @@ page0:
 
 page1:
         nnout(2) = aa2
+        ' Past the trace bound, only a traced run returns here; the slot always takes aa2.
         If aa2 = (acalc + 10) Then
             If iprint = 1 Then
                 Return
             End If
-        Else
-            aa_pp2(1) = aa2
-            laa_pp2 = 1
-            If iprint = 1 Then
-            End If
+        End If
+        aa_pp2(1) = aa2
+        laa_pp2 = 1
+        If iprint = 1 Then
         End If
     End Sub
 
@@ -1048,15 +1061,15 @@ page0:
 
 page1:
         nnout(3) = aa2
+        ' Past the trace bound, only a traced run returns here; the slot always takes aa2.
         If aa2 > (acalc + 10) Then
             If iprint = 1 Then
                 Return
             End If
-        Else
-            aa_pp3(1) = aa2
-            laa_pp3 = 1
-            If iprint = 1 Then
-            End If
+        End If
+        aa_pp3(1) = aa2
+        laa_pp3 = 1
+        If iprint = 1 Then
         End If
     End Sub
 
@@ -1182,14 +1195,14 @@ page0:
 
 page1:
         nnout(4) = aa2
+        ' Past the trace bound, only a traced run returns here; the slot always takes aa2.
         If aa2 > (acalc + 10) Then
             If iprint = 1 Then
                 Return
             End If
-        Else
-            aa_pp4(1) = aa2
-            laa_pp4 = 1
         End If
+        aa_pp4(1) = aa2
+        laa_pp4 = 1
 
         Exit Sub
     End Sub
