@@ -17,6 +17,14 @@ Public Class JobTests
                                    Optional loops As String = "1000") As Form1
         Dim f As Form1 = Global.WindowsApplication1.My.MyProject.Forms.Form1
         f.Show()
+        ' A worker ends with the run, but is free again only once its completion has been posted
+        ' back, here through xunit's context rather than the message loop the program runs in.
+        Dim waited As Integer = 0
+        Do While (Monitor.BackgroundWorker1.IsBusy Or Monitor.BackgroundWorker2.IsBusy Or Monitor.BackgroundWorker3.IsBusy) And waited < 10000
+            Application.DoEvents()
+            Threading.Thread.Sleep(1)
+            waited = waited + 1
+        Loop
         f.Tpm1.Text = pm1
         f.Tpm2.Text = pm2
         f.Ttestpriem.Text = prime
@@ -82,6 +90,54 @@ Public Class JobTests
             load.Text = "100"
         Next
         Assert.Equal({"8579", "200003", "100003", finder}, {f.Tamin.Text, f.Tp.Text, f.Tq.Text, Monitor.Tprn_end.Text})
+    End Sub
+
+    ''' <summary>
+    ''' Loop count 17 with one update: the first cycle covers 1 to 68, and worker 1's second slice
+    ''' has to start at 69, not 68, to reach amin 85. The next match lies past the cycles in base
+    ''' 2, and at 36121 in base 10.
+    ''' </summary>
+    <Theory>
+    <InlineData("2")>
+    <InlineData("10")>
+    Public Sub FourProcessesCoverEveryExponentFromTheSecondCycleOn(base As String)
+        Dim f As Form1 = Started(base:=base, nproc:="4", upd:="1", loops:="17")
+        f.ButtonStart.PerformClick()
+        Assert.Equal({"85", "2003", "1009"}, {f.Tamin.Text, f.Tp.Text, f.Tq.Text})
+    End Sub
+
+    ''' <summary>
+    ''' For 1000003 and 40000003 (amin calc 14175438), 2 has the order 6666680333334 mod n. The
+    ''' loop count starts worker 3's slice, or worker 4's, just below the next match, which that
+    ''' worker finds long before worker 1 reaches amin calc; its slot was left unwritten.
+    ''' </summary>
+    <Theory>
+    <InlineData("3333347254384", " 3")>
+    <InlineData("2222231502923", " 4")>
+    Public Sub AWorkerFindingAnExponentAboveAminCalcReportsIt(loops As String, finder As String)
+        Dim f As Form1 = Started("1000003", "40000003", prime:="0", nproc:="4", upd:="1", loops:=loops)
+        f.ButtonStart.PerformClick()
+        Assert.Equal({"6666694508772", finder}, {f.Tamin.Text, Monitor.Tprn_end.Text})
+    End Sub
+
+    <Fact>
+    Public Sub AProcessCountAboveFourRunsFourWorkers()
+        Dim f As Form1 = Started(nproc:="5")
+        f.ButtonStart.PerformClick()
+        Assert.Equal({"85", "2003", "1009"}, {f.Tamin.Text, f.Tp.Text, f.Tq.Text})
+    End Sub
+
+    ''' <summary>
+    ''' Loop count 10 with one update: the 1000 cycles cover exponents 1 to 10000, short of amin
+    ''' 86301. The last exponent tried was shown as the result.
+    ''' </summary>
+    <Theory>
+    <InlineData("2")>
+    <InlineData("10")>
+    Public Sub ASearchThatRunsOutOfCyclesLeavesTheResultsBlank(base As String)
+        Dim f As Form1 = Started(pm2:="200000", base:=base, upd:="1", loops:="10")
+        f.ButtonStart.PerformClick()
+        Assert.Equal({"86301", "", "", "", ""}, {f.Tacalc.Text, f.Tper.Text, f.Tamin.Text, f.Tp.Text, f.Tq.Text})
     End Sub
 
     <Theory>
