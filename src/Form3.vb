@@ -6,7 +6,7 @@ Public Class Form3
     Private Const npmax As Integer = 4
     ''' <summary>
     ''' state1 holds requests (StartSt, CancelSt) and state2 holds progress (ActiveSt, FinishedSt,
-    ''' Endst). The workers write these values as literals.
+    ''' Endst).
     ''' </summary>
     Public Const StartSt As Integer = 1
     Public Const ActiveSt As Integer = 2
@@ -57,8 +57,8 @@ Public Class Form3
         End If
         Do
 
-            If state1(2) = 1 Then
-                state2(2) = 2
+            If state1(2) = StartSt Then
+                state2(2) = ActiveSt
                 ' The request is cleared before the work starts, so a request made during the run
                 ' is seen on the next pass.
                 state1(2) = 0
@@ -69,13 +69,13 @@ Public Class Form3
                     np = npl(2)
                 End If
                 Geta_mod2_PP_2()
-                state2(2) = 3
+                state2(2) = FinishedSt
             Else
                 ' Polls every millisecond instead of spinning.
                 System.Threading.Thread.Sleep(1)
             End If
-        Loop Until state1(2) = 4
-        state2(2) = 5
+        Loop Until state1(2) = CancelSt
+        state2(2) = Endst
         state1(2) = 0
     End Sub
 
@@ -87,8 +87,8 @@ Public Class Form3
         If tr = 1 Then
         End If
         Do
-            If state1(3) = 1 Then
-                state2(3) = 2
+            If state1(3) = StartSt Then
+                state2(3) = ActiveSt
                 state1(3) = 0
                 If tr = 1 Then
                 End If
@@ -96,13 +96,13 @@ Public Class Form3
                     np = npl(3)
                 End If
                 Geta_mod2_PP_3()
-                state2(3) = 3
+                state2(3) = FinishedSt
             Else
                 System.Threading.Thread.Sleep(1)
             End If
 
-        Loop Until state1(3) = 4
-        state2(3) = 5
+        Loop Until state1(3) = CancelSt
+        state2(3) = Endst
         state1(3) = 0
     End Sub
 
@@ -118,20 +118,20 @@ Public Class Form3
             np = npl(4)
         End If
         Do
-            If state1(4) = 1 Then
-                state2(4) = 2
+            If state1(4) = StartSt Then
+                state2(4) = ActiveSt
                 state1(4) = 0
                 If tr = 1 Then
                 End If
                 Geta_mod2_PP_4()
 
-                state2(4) = 3
+                state2(4) = FinishedSt
             Else
                 System.Threading.Thread.Sleep(1)
             End If
 
-        Loop Until state1(4) = 4
-        state2(4) = 5
+        Loop Until state1(4) = CancelSt
+        state2(4) = Endst
         state1(4) = 0
 
     End Sub

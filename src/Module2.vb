@@ -100,7 +100,7 @@ Module Module2
         Form3.Tnp.Text = np
         Assign(xn)
         System.Windows.Forms.Application.DoEvents()
-        For j = 1 To 4
+        For j = 1 To npmax
             asize(j) = loopcnt
         Next j
 
@@ -151,7 +151,7 @@ Module Module2
         prn_end = 0
         updcycle = 0
 
-        For i = 1 To 4
+        For i = 1 To npmax
             pr_end(i) = 0
             nnout(i) = 0
         Next i
@@ -178,10 +178,10 @@ Module Module2
         astr(4) = astr(3) + asize(3)
 
         For i = 1 To np
-            state1(i) = 1
+            state1(i) = StartSt
             state2(i) = 0
         Next i
-        state2(1) = 2
+        state2(1) = ActiveSt
         state1(1) = 0
         ' Steps per progress block, floored. For example asize 1000 with N_upd 10 gives 100 steps,
         ' and N_upd blocks make one cycle. asize 1000 with N_upd 3 gives 333.
@@ -332,14 +332,14 @@ page1:
         End If
         ' This routine and Geta_mod10_PP use state2 as the done flag, while Geta_mod2_PP_old uses
         ' state1.
-        state2(1) = 3
+        state2(1) = FinishedSt
 
         For lnn = 1 To np
 page3:
             System.Windows.Forms.Application.DoEvents()
             ' Busy-waits with DoEvents until every worker's state2 reads 3. If any worker never
             ' sets it, this loop never ends.
-            If state2(lnn) <> 3 Then
+            If state2(lnn) <> FinishedSt Then
                 GoTo page3
             End If
         Next lnn
@@ -398,7 +398,7 @@ page3:
 
         prn_end = 0
 
-        For i = 1 To 4
+        For i = 1 To npmax
             pr_end(i) = 0
             nnout(i) = 0
         Next i
@@ -421,10 +421,10 @@ page3:
         astr(4) = astr(3) + asize(3)
 
         For i = 1 To np
-            state1(i) = 1
+            state1(i) = StartSt
             state2(i) = 0
         Next i
-        state1(1) = 2
+        state1(1) = ActiveSt
         iOLC = Int(asize(1) / N_upd)
         Form3.TBstate1.Text = Str(state1(1))
         If iprint = 1 Then
@@ -596,18 +596,18 @@ page0:
         End If
         If iprint = 1 Then
         End If
-        state1(1) = 3
+        state1(1) = FinishedSt
 
         For lnn = 1 To np
 page3:
             System.Windows.Forms.Application.DoEvents()
-            If state1(lnn) <> 3 Then
+            If state1(lnn) <> FinishedSt Then
                 GoTo page3
             End If
         Next lnn
         ' After every state1 reads 3, worker 1 moves to 5. This routine checks neither stopreq nor
         ' sets ierr.
-        state1(1) = 5
+        state1(1) = Endst
 
         If prn_end = 1 Then aa(1) = aa_pp1(1)
         If prn_end = 2 Then aa(1) = aa_pp2(1)
@@ -659,7 +659,7 @@ page3:
 
         prn_end = 0
 
-        For i = 1 To 4
+        For i = 1 To npmax
             pr_end(i) = 0
             nnout(i) = 0
         Next i
@@ -677,10 +677,10 @@ page3:
         astr(3) = astr(2) + asize(2)
         astr(4) = astr(3) + asize(3)
         For i = 1 To np
-            state1(i) = 1
+            state1(i) = StartSt
             state2(i) = 0
         Next i
-        state2(1) = 2
+        state2(1) = ActiveSt
         state1(1) = 0
         iOLC = Int(asize(1) / N_upd)
         Form3.TBstate1.Text = Str(state1(1))
@@ -765,17 +765,17 @@ page1:
         If iprint = 1 Then
         End If
         ' The done flag here is state2, as in Geta_mod2_PP, then 5 once all workers read 3.
-        state2(1) = 3
+        state2(1) = FinishedSt
 
         For lnn = 1 To np
 page3:
             System.Windows.Forms.Application.DoEvents()
-            If state2(lnn) <> 3 Then
+            If state2(lnn) <> FinishedSt Then
                 GoTo page3
             End If
         Next lnn
 
-        state2(1) = 5
+        state2(1) = Endst
 
         If prn_end = 1 Then aa(1) = aa_pp1(1)
         If prn_end = 2 Then aa(1) = aa_pp2(1)
@@ -1273,19 +1273,19 @@ page1:
                 Select Case lbk
 
                     Case 1
-                        state1(lbk) = 4
+                        state1(lbk) = CancelSt
                         If ibk = 1 Then
                         End If
                     Case 2
-                        state1(lbk) = 4
+                        state1(lbk) = CancelSt
                         If ibk = 1 Then
                         End If
                     Case 3
-                        state1(lbk) = 4
+                        state1(lbk) = CancelSt
                         If ibk = 1 Then
                         End If
                     Case 4
-                        state1(lbk) = 4
+                        state1(lbk) = CancelSt
                         If ibk = 1 Then
                         End If
                 End Select
@@ -1295,7 +1295,7 @@ page1:
         ' Worker 1's state1 entry is reset to 0 after being marked 4, and its state2 entry becomes
         ' 5.
         np = npreq
-        state2(1) = 5
+        state2(1) = Endst
         state1(1) = 0
 
     End Sub
