@@ -199,7 +199,7 @@ Partial Module Module1
     Sub Geta_mod2_Array(ByVal xval() As Object, ByVal lxval As Object, ByVal aa() As Object, ByRef laa As Object, ByVal n() As Object, ByVal ln As Object)
         ' xval is residu
         ' aa the result quotien n*aa=xval
-        Dim xr(100) As Object
+        Dim xr(ardim) As Object
         Dim acalc1 = 1
         Dim bi = 0
         Dim ss

@@ -19,7 +19,7 @@ Partial Module Module1
         one(1) = 1
         lone = 1
 
-        ReDim divq1(100), divqt(100), rest1(100)
+        ReDim divq1(ardim), divqt(ardim), rest1(ardim)
         ' Quotient digits start at 0, not Nothing, as the passes may set only some of them.
         For nn = 0 To lin1
             rest1(nn) = in1(nn)

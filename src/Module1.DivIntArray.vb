@@ -17,9 +17,9 @@ Module Module1
         '       quot(lquot): div1n
         '       rest(lrest)
         '------------------------------------------------------------------
-        Dim outr(100) As Int64   'remainder
-        Dim outq(100) As Int64   'quotent
-        Dim outs(100) As Int64   'temp for remender
+        Dim outr(ardim) As Int64   'remainder
+        Dim outq(ardim) As Int64   'quotent
+        Dim outs(ardim) As Int64   'temp for remender
         Dim lout, lline, lprod As Integer
         Dim sign, ledet, lsig As Integer
         Dim div2, in2 As Int64

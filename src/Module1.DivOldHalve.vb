@@ -28,7 +28,7 @@ Partial Module Module1
         ' The constant one, used later to step the quotient down.
         ione(1) = 1
         lone = 1
-        Dim p5(100), out1(100), in2(100) As Long
+        Dim p5(ardim), out1(ardim), in2(ardim) As Long
         For idx As Integer = 0 To lin1
             in2(idx) = in1(idx)
         Next idx
@@ -246,7 +246,7 @@ Partial Module Module1
 
         ker = 0
         bg = 0
-        Dim p5(100)
+        Dim p5(ardim)
         If (ker = 1) Then
             Print_array("Div_2_array Start " & Str(m1980) & " in1 ", in1, lin1)
         End If

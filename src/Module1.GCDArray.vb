@@ -10,7 +10,7 @@ Partial Module Module1
         ' a1(1 To la1) and b1(1 To lb1) to give the result res(1
         ' To lres).  Uses the Euclidean Algorithm.
 
-        Dim a(100) As Object, b(100) As Object, aa As Object, ay As Object, f As Object, g As Integer, c As Object
+        Dim a(ardim) As Object, b(ardim) As Object, aa As Object, ay As Object, f As Object, g As Integer, c As Object
         Dim d As Object, e As Object, az As Object, ba As Integer, I2 As Object, m As Object, s As String, bc As Object
         Dim l As Integer, ap As Object, ae As Integer, ak As Object
 
@@ -22,12 +22,12 @@ Partial Module Module1
             Exit Sub
         End If
 
-        Dim ara1(100) As Object
-        Dim ara2(100) As Object
+        Dim ara1(ardim) As Object
+        Dim ara2(ardim) As Object
         Dim narg1 As Integer
         Dim narg2 As Integer
-        Dim arr1(100) As Object
-        Dim arr2(100) As Object
+        Dim arr1(ardim) As Object
+        Dim arr2(ardim) As Object
 
 
         Dim time_start As Object
@@ -157,17 +157,17 @@ Partial Module Module1
         ' a1(1 To la1) and b1(1 To lb1) to give the result res(1
         ' To lres).  Uses the Euclidean Algorithm.
 
-        Dim a(100) As Long, b(100) As Long, d As Object
+        Dim a(ardim) As Long, b(ardim) As Long, d As Object
 
-        Dim e(100) As Long, i As Integer, j As Integer
+        Dim e(ardim) As Long, i As Integer, j As Integer
 
         Dim k As Object, l As Object
 
-        Dim ara1(100) As Long
+        Dim ara1(ardim) As Long
         Dim narg1 As Integer
         Dim narg2 As Integer
-        Dim arr1(100) As Long
-        Dim arr2(100) As Long
+        Dim arr1(ardim) As Long
+        Dim arr2(ardim) As Long
 
         Dim i2 As Integer, m1 As Object, m2 As Object, m3 As Object
         Dim time_start As Object

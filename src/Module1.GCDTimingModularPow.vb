@@ -9,7 +9,7 @@ Partial Module Module1
         Dim a, b As Object
         Dim txt As String
         Dim N As Object
-        Dim A_loop(100), B_loop(100) As Object
+        Dim A_loop(ardim), B_loop(ardim) As Object
         Dim u, v As Object
         Dim i, k As Integer
         Dim x As Object
@@ -22,11 +22,11 @@ Partial Module Module1
         Dim kloop As Object
 
 
-        Dim vg(100) As Object
-        Dim wg(100) As Object
+        Dim vg(ardim) As Object
+        Dim wg(ardim) As Object
 
-        ReDim tmp_re(100)
-        ReDim quo(100)
+        ReDim tmp_re(ardim)
+        ReDim quo(ardim)
 
         txt = ""
         Dim stop_time, start_time
@@ -234,7 +234,7 @@ next_km:
         Dim a, b As Object
         Dim txt As String
         Dim N As Object
-        Dim A_loop(100), B_loop(100) As Int64
+        Dim A_loop(ardim), B_loop(ardim) As Int64
         Dim u, v As Object
         Dim i, k As Integer
         Dim x As Object
@@ -247,11 +247,11 @@ next_km:
         Dim kloop As Object
 
 
-        Dim vg(100) As Int64
-        Dim wg(100) As Int64
+        Dim vg(ardim) As Int64
+        Dim wg(ardim) As Int64
 
-        ReDim tmp_re(100)
-        ReDim quo(100)
+        ReDim tmp_re(ardim)
+        ReDim quo(ardim)
 
         txt = ""
         Dim start_time

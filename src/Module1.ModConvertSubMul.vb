@@ -7,8 +7,8 @@ Partial Module Module1
         'ex.
         'Mod_Simple_Int_array(p1,lp1,n2,ln2,mod3,lmod3)
 
-        Dim qt(100) As Int64
-        Dim qt1(100) As Int64
+        Dim qt(ardim) As Int64
+        Dim qt1(ardim) As Int64
         Dim temp1 As Int64
         Dim lqt As Integer
         Dim lqt1 As Integer
@@ -71,7 +71,7 @@ Partial Module Module1
         'ex.
         'Mod_C_array(am1(),lam1,nt,mod2)
 
-        Dim dum1(100) As Int64
+        Dim dum1(ardim) As Int64
         Dim lam As Integer
         Dim ii As Integer = 0
 
@@ -159,7 +159,7 @@ Partial Module Module1
         'l=length out=incoming ain outgoing from computer
         Dim c As String
         Dim m As Int64
-        Dim dum(100) As Object
+        Dim dum(ardim) As Object
         Dim rat, pl As Integer, k As Integer
         Dim BLANK As String = "              "
         Dim ityp As Integer = 0
@@ -203,7 +203,7 @@ Partial Module Module1
         'l=length out=incoming ain outgoing from computer
         Dim c As String
         Dim m As Int64
-        Dim dum(100) As Int64
+        Dim dum(ardim) As Int64
         Dim rat, ll As Integer
         Dim BLANK As String = "              "
         Dim ityp As Integer = 0
@@ -452,7 +452,7 @@ Partial Module Module1
     Public Sub Sub_array(ByVal p1(), ByVal lp1, ByVal p2(), ByVal lp2, ByVal p3(), ByRef lp3)
         'p1=p1-p2
         'p1 larger array
-        Dim p2t(100)
+        Dim p2t(ardim)
         Dim i As Integer, ptemp1, sign1
         ptemp1 = 0
         sign1 = 1
@@ -476,7 +476,7 @@ Partial Module Module1
     Public Sub Sub_Int_array(ByVal p1() As Int64, ByVal lp1 As Integer, ByVal p2() As Int64, ByVal lp2 As Integer, ByVal p3() As Int64, ByRef lp3 As Integer)
         'p1=p1-p2
         'p1 larger array
-        Dim p2t(100) As Int64
+        Dim p2t(ardim) As Int64
         Dim i As Integer, ptemp1, sign1
         ptemp1 = 0
         sign1 = 1
@@ -502,7 +502,7 @@ Partial Module Module1
 
     Sub Mul_array(ByVal p1(), ByVal lp1, ByVal p2(), ByVal lp2, ByVal out1(), ByRef lout1)
         'mult two numbers 
-        Dim dum1(100)
+        Dim dum1(ardim)
         Dim lpm As Integer
         Dim dump1, n12, n1, carry As Int64
         Dim di As Object, k As Integer
@@ -586,7 +586,7 @@ Partial Module Module1
 
     Sub Mul_Int_array(ByVal in1() As Int64, ByVal lin1 As Integer, ByVal in2() As Int64, ByVal lin2 As Integer, ByVal out1() As Int64, ByRef lout1 As Integer)
         'mult two numbers 
-        Dim dum1(100) As Int64
+        Dim dum1(ardim) As Int64
         Dim eea, k As Integer
         Dim dump11, n12, n1, carry As Int64
         Dim dump1, varpl1, varpl2 As Int64

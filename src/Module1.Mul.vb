@@ -11,7 +11,7 @@ Partial Module Module1
         Dim lout As Integer
         Dim i, j As Integer
         Dim carry As Long
-        Dim t(100) As Long
+        Dim t(ardim) As Long
         Dim t2, t3, t4, t7 As Long
         Dim t5, t6 As Object
         Dim sign As Integer
@@ -108,7 +108,7 @@ Partial Module Module1
         Dim lout As Integer
         Dim i, j As Integer
         Dim carry As Long
-        Dim t(100) As Long
+        Dim t(ardim) As Long
         Dim t2, t3, t4, t7 As Long
         Dim t5, t6 As Long
         Dim sign As Integer
@@ -194,7 +194,7 @@ Partial Module Module1
         'This is used as a two division method
         'p1, p2, p3 use the format of number array
         Dim i, j, k As Object
-        Dim carry, s, t(100) As Object
+        Dim carry, s, t(ardim) As Object
         Dim dbg As Object = 0
 
         k = lp1
@@ -236,7 +236,7 @@ Partial Module Module1
         Dim i, j As Integer
         Dim k As Object
         Dim carry, s As Object
-        Dim t(100) As Long
+        Dim t(ardim) As Long
         Dim dbg As Object = 0
 
         k = lp1

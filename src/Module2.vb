@@ -29,14 +29,14 @@ Module Module2
 
     Public trace_pp As Integer
     Public aa_pp As Int64
-    Public aa_pp1(100) As Int64
-    Public aa_pp2(100) As Int64
-    Public aa_pp3(100) As Int64
-    Public aa_pp4(100) As Int64
+    Public aa_pp1(ardim) As Int64
+    Public aa_pp2(ardim) As Int64
+    Public aa_pp3(ardim) As Int64
+    Public aa_pp4(ardim) As Int64
     Public laa_pp1, laa_pp2, laa_pp3, laa_pp4 As Integer
-    Public n_pp(100) As Int64
+    Public n_pp(ardim) As Int64
     Public ln_pp As Integer
-    Public xval_pp(100) As Int64
+    Public xval_pp(ardim) As Int64
     Public lxval_pp As Integer
     ''' <summary>
     ''' The run's base, 2 or 10, set by Geta_mod2_PP or Geta_mod10_PP for the workers' seed and step.
@@ -123,9 +123,9 @@ Module Module2
     Sub Geta_mod2_PP(xval() As Int64, lxval As Integer, aa() As Int64, ByRef laa As Integer, n() As Int64, ln As Integer, ByRef ierr As Integer)
         Dim i As Integer
         Dim aa2, j0, iOLC As Int64
-        Dim accum(100) As Int64
-        Dim xna(100) As Int64
-        Dim xndum(100) As Int64
+        Dim accum(ardim) As Int64
+        Dim xna(ardim) As Int64
+        Dim xndum(ardim) As Int64
         Dim iloop, iloop2, lxndum, lxval2, ix, itest, iprint As Integer
         Dim accumst, xnstr, nstr As String
         Dim lnn, icycle, iupd As Integer
@@ -372,9 +372,9 @@ page3:
     Sub Geta_mod2_PP_old(xval() As Int64, lxval As Integer, aa() As Int64, ByRef laa As Integer, n() As Int64, ln As Integer, ByRef ierr As Integer)
         Dim i As Integer
         Dim aa2, j0, iOLC As Int64
-        Dim accum(100) As Int64
-        Dim xna(100) As Int64
-        Dim xndum(100) As Int64
+        Dim accum(ardim) As Int64
+        Dim xna(ardim) As Int64
+        Dim xndum(ardim) As Int64
         Dim iloop, iloop2, lxndum, lxval2, ix, itest, iprint As Integer
         Dim accumst, xnstr As String
         Dim lnn, icycle, iupd As Integer
@@ -630,10 +630,10 @@ page3:
     Sub Geta_mod10_PP(xval() As Int64, lxval As Integer, aa() As Int64, ByRef laa As Integer, n() As Int64, ln As Integer, ByRef ierr As Integer)
         Dim i As Integer
         Dim aa2, j0, iOLC As Int64
-        Dim n1(100) As Int64
-        Dim accum(100) As Int64
-        Dim xndum(100) As Int64
-        Dim xn1(100), xa1(100) As Int64
+        Dim n1(ardim) As Int64
+        Dim accum(ardim) As Int64
+        Dim xndum(ardim) As Int64
+        Dim xn1(ardim), xa1(ardim) As Int64
         Dim iloop, iloop2, lxndum, xln, ix, itest, iprint As Integer
         Dim xnstr, nstr, xn1str As String
         Dim lnn, icycle, iupd As Integer
@@ -807,9 +807,9 @@ page3:
     Sub Geta_mod2_PP_2()
         Dim i As Integer
         Dim aa2, j0, iOLC As Int64
-        Dim accum(100) As Int64
-        Dim xna(100) As Int64
-        Dim n1(100) As Int64
+        Dim accum(ardim) As Int64
+        Dim xna(ardim) As Int64
+        Dim n1(ardim) As Int64
         Dim iloop, iloop2, ln1, lxval2, lodd, itest, iprint, ierr As Integer
         Dim accumst, xnstr As String
         Dim icycle, iupd, ix As Integer
@@ -946,9 +946,9 @@ page1:
     Sub Geta_mod2_PP_3()
         Dim i As Integer
         Dim aa2, j0, iOLC As Int64
-        Dim accum(100) As Int64
-        Dim xna(100) As Int64
-        Dim n1(100) As Int64
+        Dim accum(ardim) As Int64
+        Dim xna(ardim) As Int64
+        Dim n1(ardim) As Int64
         Dim iloop, iloop2, ln1, lxval2, lodd, itest, iprint, ierr As Integer
         Dim accumst, xnstr As String
         Dim icycle, iupd, ix As Integer
@@ -1080,9 +1080,9 @@ page1:
     Sub Geta_mod2_PP_4()
         Dim i As Integer
         Dim aa2, j0, iOLC As Int64
-        Dim accum(100) As Int64
-        Dim xna(100) As Int64
-        Dim n1(100) As Int64
+        Dim accum(ardim) As Int64
+        Dim xna(ardim) As Int64
+        Dim n1(ardim) As Int64
         Dim iloop, iloop2, ln1, lxval2, lodd, itest, iprint, ierr As Integer
         Dim accumst, xnstr As String
         Dim icycle, iupd, ix As Integer
