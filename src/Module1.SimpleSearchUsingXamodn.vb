@@ -237,7 +237,7 @@ Partial Module Module1
                     h = 4
                 End If
                 lc = lc + 1
-                If lc > ardim Then
+                If lc > 100 Then
                     ierr = 5
                 End If
             Loop Until argument = 0

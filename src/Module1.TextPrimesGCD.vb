@@ -136,7 +136,7 @@ Partial Module Module1
             Exit Sub
         End If
         a = a + 2   'make a odd
-        b = Int(a / ardim)
+        b = Int(a / 100)
         GoTo 9
     End Sub
     '===========================================================

@@ -356,7 +356,7 @@ Partial Module Module1
         Form1.Tq.Text = h6
         ' Below 100 seconds the time is shown in milliseconds, at most 100000, which fits in an
         ' Integer.
-        If elap < ardim Then
+        If elap < 100 Then
             i = elap * 1000
             Form1.Lsec.Text = "msec"
         Else
