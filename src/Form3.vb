@@ -49,7 +49,6 @@ Public Class Form3
     ''' 1.
     ''' </summary>
     Private Sub BackgroundWorker1_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
-        Dim worker As System.ComponentModel.BackgroundWorker = DirectCast(sender, System.ComponentModel.BackgroundWorker)
         Dim tr As Integer = 0
         If trace_pp = 1 Then tr = 1
         state2(2) = 0
@@ -80,7 +79,6 @@ Public Class Form3
     End Sub
 
     Private Sub BackgroundWorker2_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker2.DoWork
-        Dim worker As System.ComponentModel.BackgroundWorker = DirectCast(sender, System.ComponentModel.BackgroundWorker)
         Dim tr As Integer = 0
         If trace_pp = 1 Then tr = 1
         state2(3) = 0
@@ -107,7 +105,6 @@ Public Class Form3
     End Sub
 
     Private Sub BackgroundWorker3_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker3.DoWork
-        Dim worker As System.ComponentModel.BackgroundWorker = DirectCast(sender, System.ComponentModel.BackgroundWorker)
         Dim tr As Integer = 0
         If trace_pp = 1 Then tr = 1
         state2(4) = 0

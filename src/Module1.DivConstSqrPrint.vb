@@ -45,7 +45,7 @@ Partial Module Module1
                 lout1 = lout1 - 1
                 If lout1 = 0 Then lout1 = 1
             End If
-            out2(1) = CLng(carry)
+            out2(1) = carry
             lout2 = 1
         End If
         If disp = 1 Then Print_Int_array("Div_2_Int_array  rest " & Str(carry) & " out1 ", out1, lout1)

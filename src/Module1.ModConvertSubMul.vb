@@ -224,7 +224,7 @@ Partial Module Module1
             c = Mid(BLANK, 1, digl - m) + c
         End If
         l = Len(c)
-        rat = Int(CDbl(l) / CDbl(digl) + 0.5)
+        rat = Int(l / digl + 0.5)
         Dim i As Integer
         For i = 1 To rat
             ' Group 1 is the least significant. With digl = 4, "-123456789" becomes "
@@ -309,11 +309,9 @@ Partial Module Module1
             fp1 = -fp1
         End If
 
-        fp1 = fp1
-
         ' Values below 1, including any fraction, become the single group 0.
         If fp1 >= 1 Then
-            alog = Int(Math.Log10(fp1 * 1) + 1)
+            alog = Int(Math.Log10(fp1) + 1)
             lin1 = Int((alog / digl) + 1)
         Else
             lin1 = 1
@@ -493,7 +491,7 @@ Partial Module Module1
             Print_Int_array("Sub_array p1", p1, lp1)
         End If
         If ptemp1 = 1 Then
-            Print_Int_array("Sub_array p2", p2t, CInt(i))
+            Print_Int_array("Sub_array p2", p2t, i)
         End If
 
         Add_Int_array(p1, lp1, p2t, i, p3, lp3)

@@ -17,7 +17,6 @@ Partial Module Module1
     Sub Main_Int()
         Dim amin As Long
         Dim ccc As Object
-        Dim timea As DateFormat
         Dim elap As Object
         Dim i, indi As Integer
         Dim screen As Point
@@ -196,7 +195,6 @@ Partial Module Module1
         Application.DoEvents()
         If trace_aaa = 1 Then
         End If
-        timea = Timer
         tstart = Timer
         tempx4 = ""
         Ssecp = ""
