@@ -25,15 +25,15 @@ Partial Module Module1
         Dim stpcnt, mlenp, l2dat, l2length, cntall, indf, total1, lenl, findlen, kl, clo, lper, sec1prev, lens, lenp As Integer
         Dim sint_length, Lm, findlens, l2total, pc1, lstop, tttt, cl, cnt1 As Integer
         Dim ss, pp, qq As Object
-        Dim filn As String
-        Dim total As Integer
-        Dim h6 As String
+        Dim sp As String
+        Dim iprime As Integer
+        Dim sq As String
         Dim cpuTimed As Object
         Dim ww As Object
         Dim emin, tmax, tsqr As Long
-        Dim st07, st08, namax, smin, nn, sq1name, sq2name, Trealp2, st09, fronta As String
+        Dim st07, st08, namax, smin, nn, sn12, sn14, Trealp2, st09, fronta As String
         Dim sint, spm, secp, secp2, spm4, Sprealp2, nsqr, scap, Sprealp4 As String
-        Dim filen As Object
+        Dim sdtime As Object
         Dim smod, sstop, prevsq As String
         Dim ac(10) As Single
         Dim us6(ardim), u2(ardim), u5(ardim) As Long
@@ -62,8 +62,8 @@ Partial Module Module1
         amin = 0
         tempx1 = 0
         cpuTimed = 0
-        sq1name = ""
-        sq2name = ""
+        sn12 = ""
+        sn14 = ""
         Trealp2 = ""
         nn = ""
         st09 = ""
@@ -82,8 +82,8 @@ Partial Module Module1
         sstop = ""
         prevsq = ""
         smod = ""
-        filn = ""
-        h6 = ""
+        sp = ""
+        sq = ""
         tempx5 = ""
         nn = ""
         secp2 = ""
@@ -91,7 +91,7 @@ Partial Module Module1
         trace_pp = 0
         ccc = 0
         '============================================
-        total = Val(Form1.Ttestpriem.Text)
+        iprime = Val(Form1.Ttestpriem.Text)
         Tx = Val(Form1.Tx.Text)
         Form3.Visible = True
         screen.X = Form1.Location.X + Form1.Width
@@ -137,7 +137,7 @@ Partial Module Module1
         If u1(1) Mod 2 = 0 Then u1(1) = u1(1) + 1
         ' Only a setting of 1 moves the inputs to primes; otherwise they are used as typed, after
         ' the odd adjustment.
-        If total = 1 Then
+        If iprime = 1 Then
             Form1.Lmesg1.Text = "Prime #1"
             Application.DoEvents()
             GETPRIME_Int_array(u1, lens, u1, lens)
@@ -151,7 +151,7 @@ Partial Module Module1
         secp2 = Form1.Tpm2.Text
         Asci_Int_array(secp2, istart, u2, lenp, indi)
         If u2(1) Mod 2 = 0 Then u2(1) = u2(1) + 1
-        If total = 1 Then
+        If iprime = 1 Then
             Form1.Lmesg1.Text = "Prime #2"
             Application.DoEvents()
             GETPRIME_Int_array(u2, lenp, u2, lenp)
@@ -209,13 +209,13 @@ Partial Module Module1
         Secps = Secps & "   amin " & st07
         Add_Int_array(u3, mlenp, ione, lone, u4, l2dat)
         Div_2_Int_array(u4, l2dat, us1, Lm, u13, lenl)
-        Array_Int_Asci(us1, Lm, sq1name)
-        Form1.Tn12.Text = sq1name
+        Array_Int_Asci(us1, Lm, sn12)
+        Form1.Tn12.Text = sn12
         ' amax = (n+1)/2 - floor(sqrt(n)), the value for the split 1 * n; for n = 143 it is 72 -
         ' 11 = 61.
         Sub_Int_array(us1, Lm, u8, findlens, u6, indf)
         Array_Int_Asci(u6, indf, st08)
-        Secps = Secps & " (n+1)/2 " & sq1name & "   amax " & st08
+        Secps = Secps & " (n+1)/2 " & sn12 & "   amax " & st08
         Form1.Tamax.Text = st08
         ' The exponent is amax - amin, 60 in the example. Each pass below halves it in place
         ' before the power, so the exponents run 60, 30, 15, 7.
@@ -260,10 +260,10 @@ Partial Module Module1
             Array_Int_Asci(u5, tnn_end, st07)
             Sprealp = Sprealp & " amin/2 " & st07
             Div_2_Int_array(us1, Lm, us4, l2total, u13, lenl)
-            Array_Int_Asci(us4, l2total, sq2name)
+            Array_Int_Asci(us4, l2total, sn14)
             Sub_Int_array(us4, l2total, u14, clo, us5, l2length)
             Array_Int_Asci(us5, l2length, namax)
-            Sprealp = Sprealp & " (n+1)/4 " & sq2name & " amax/2 " & namax
+            Sprealp = Sprealp & " (n+1)/4 " & sn14 & " amax/2 " & namax
             Asci_Int_array(namax, istart, us5, l2length, indi)
             Modular_2_exp_Int_array(us5, l2length, u3, mlenp, u7, tttt, mm, indi)
             Array_Int_Asci(u7, tttt, sstop)
@@ -332,14 +332,14 @@ Partial Module Module1
                 ' p is the midpoint plus the half difference and q the midpoint minus it, so 12 +
                 ' 1 = 13 and 12 - 1 = 11.
                 Add_Int_array(u13, l2dat, us2, findlen, u12, sint_length)
-                Array_Int_Asci(u12, sint_length, filn)
+                Array_Int_Asci(u12, sint_length, sp)
                 Sub_Int_array(u13, l2dat, us2, findlen, u12, sint_length)
-                Array_Int_Asci(u12, sint_length, h6)
+                Array_Int_Asci(u12, sint_length, sq)
             End If
         End If
         Ssecp = Ssecp & "  " & fronta & " "
         Ssecp = Ssecp + tempx4
-        Ssecp = Ssecp & " y " & tempx5 & " p " & filn & " q " & h6
+        Ssecp = Ssecp & " y " & tempx5 & " p " & sp & " q " & sq
         Cancel(1)
         Form3.Tnp.Text = 1
         timeb = Timer
@@ -350,8 +350,8 @@ Partial Module Module1
         Ssecp = Ssecp & " Dtime" & Str(elap)
         Form1.Tper.Text = sint
         Form1.Tamin.Text = smin
-        Form1.Tp.Text = filn
-        Form1.Tq.Text = h6
+        Form1.Tp.Text = sp
+        Form1.Tq.Text = sq
         ' Below 100 seconds the time is shown in milliseconds, at most 100000, which fits in an
         ' Integer.
         If elap < 100 Then
@@ -361,9 +361,9 @@ Partial Module Module1
             i = elap
             Form1.Lsec.Text = "sec"
         End If
-        filen = Str(i)
-        Form1.TDtime.Text = filen
-        Ssecp = Ssecp + filen + " " + Form1.Lsec.Text
+        sdtime = Str(i)
+        Form1.TDtime.Text = sdtime
+        Ssecp = Ssecp + sdtime + " " + Form1.Lsec.Text
         Application.DoEvents()
         Form3.Monitor()
         Form1.ButtonStart.Visible = True

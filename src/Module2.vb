@@ -126,7 +126,7 @@ Module Module2
         Dim accum(ardim) As Int64
         Dim xna(ardim) As Int64
         Dim xndum(ardim) As Int64
-        Dim iloop, iloop2, lxndum, lxval2, ix, itest, iprint As Integer
+        Dim iloop, iloop2, lxndum, carry, ix, itest, iprint As Integer
         Dim accumst, xnstr, nstr As String
         Dim lnn, icycle, iupd As Integer
         Dim h0 As Integer
@@ -231,19 +231,19 @@ Module Module2
                         End If
                     Else
                         aa2 = aa2 + 1
-                        lxval2 = 0
+                        carry = 0
                         If iprint = 2 And aa2 < 1000 Then
                             Array_Int_Asci(accum, iloop, accumst)
                         End If
                         For i = 1 To iloop
-                            accum(i) = lxval2 + accum(i) * 2
-                            lxval2 = 0
+                            accum(i) = carry + accum(i) * 2
+                            carry = 0
                             If accum(i) >= pow Then
                                 accum(i) = accum(i) - pow
-                                lxval2 = 1
+                                carry = 1
                             End If
                         Next i
-                        If lxval2 = 1 Then
+                        If carry = 1 Then
                             iloop = iloop + 1
                             accum(iloop) = 1
                         End If
@@ -375,7 +375,7 @@ page3:
         Dim accum(ardim) As Int64
         Dim xna(ardim) As Int64
         Dim xndum(ardim) As Int64
-        Dim iloop, iloop2, lxndum, lxval2, ix, itest, iprint As Integer
+        Dim iloop, iloop2, lxndum, carry, ix, itest, iprint As Integer
         Dim accumst, xnstr As String
         Dim lnn, icycle, iupd As Integer
         Dim h0 As Integer
@@ -459,7 +459,7 @@ page3:
                         End If
                     Else
                         aa2 = aa2 + 1
-                        lxval2 = 0
+                        carry = 0
                         ' lxn1 is how many words accum is short of xval, less one, capped at 8.
                         ' 8^lxn1 is below pow^lxn1, so multiplying by it cannot yet bring accum to
                         ' the word count of xval, and no skipped exponent could have matched; one
@@ -477,26 +477,26 @@ page3:
                             ' exponents.
                             Case 1
                                 For m = 1 To iloop
-                                    accum(m) = lxval2 + accum(m) * 8
+                                    accum(m) = carry + accum(m) * 8
                                     ' A multiplier larger than 2 can carry more than 1 per word,
                                     ' so the carry is the full quotient by pow.
-                                    lxval2 = Int(accum(m) / pow)
-                                    accum(m) = accum(m) - lxval2 * pow
+                                    carry = Int(accum(m) / pow)
+                                    accum(m) = accum(m) - carry * pow
                                     If accum(m) < 0 Then
                                         End
                                     End If
                                 Next m
                                 aa2 = aa2 + 2
                                 j0 = j0 + 2
-                                If lxval2 > 0 Then
+                                If carry > 0 Then
                                     iloop = iloop + 1
-                                    accum(iloop) = lxval2
+                                    accum(iloop) = carry
                                 End If
                             Case Is > 1 '6.8.14
                                 For m1 = 1 To iloop
-                                    accum(m1) = lxval2 + accum(m1) * xnpower(lxn1)
-                                    lxval2 = Int(accum(m1) / pow)
-                                    accum(m1) = accum(m1) - lxval2 * pow
+                                    accum(m1) = carry + accum(m1) * xnpower(lxn1)
+                                    carry = Int(accum(m1) / pow)
+                                    accum(m1) = accum(m1) - carry * pow
                                     If accum(m1) < 0 Then
                                         End
                                     End If
@@ -504,17 +504,17 @@ page3:
                                 aa2 = aa2 + lxn1 * 3 - 1
                                 j0 = j0 + lxn1 * 3 - 1
 
-                                If lxval2 > 0 Then
+                                If carry > 0 Then
                                     iloop = iloop + 1
-                                    accum(iloop) = lxval2
+                                    accum(iloop) = carry
                                 End If
                             ' accum has as many words as xval or more, so only single doublings
                             ' are taken.
                             Case Is < 1
                                 For m = 1 To iloop
-                                    accum(m) = lxval2 + accum(m) * 2
-                                    lxval2 = Int(accum(m) / pow)
-                                    accum(m) = accum(m) - lxval2 * pow
+                                    accum(m) = carry + accum(m) * 2
+                                    carry = Int(accum(m) / pow)
+                                    accum(m) = accum(m) - carry * pow
                                     If accum(m) < 0 Then
                                         End
                                     End If
@@ -522,7 +522,7 @@ page3:
                                 '####07.07.08
                                 If iprint = 1 And iloop > 3 And iloop < 6 Then
                                 End If
-                                If lxval2 = 1 Then
+                                If carry = 1 Then
                                     iloop = iloop + 1
                                     accum(iloop) = 1
                                 End If
@@ -810,7 +810,7 @@ page3:
         Dim accum(ardim) As Int64
         Dim xna(ardim) As Int64
         Dim n1(ardim) As Int64
-        Dim iloop, iloop2, ln1, lxval2, lodd, itest, iprint, ierr As Integer
+        Dim iloop, iloop2, ln1, carry, lodd, itest, iprint, ierr As Integer
         Dim accumst, xnstr As String
         Dim icycle, iupd, ix As Integer
         Dim h0 As Integer
@@ -864,16 +864,16 @@ page3:
                         If iloop >= ln_pp Then Mod_Simple_Int_array(accum, iloop, n_pp, ln_pp, accum, iloop)
                     Else
                         aa2 = aa2 + 1
-                        lxval2 = 0
+                        carry = 0
                         For i = 1 To iloop
-                            accum(i) = lxval2 + accum(i) * 2
-                            lxval2 = 0
+                            accum(i) = carry + accum(i) * 2
+                            carry = 0
                             If accum(i) >= pow Then
                                 accum(i) = accum(i) - pow
-                                lxval2 = 1
+                                carry = 1
                             End If
                         Next i
-                        If lxval2 = 1 Then
+                        If carry = 1 Then
                             iloop = iloop + 1
                             accum(iloop) = 1
                         End If
@@ -949,7 +949,7 @@ page1:
         Dim accum(ardim) As Int64
         Dim xna(ardim) As Int64
         Dim n1(ardim) As Int64
-        Dim iloop, iloop2, ln1, lxval2, lodd, itest, iprint, ierr As Integer
+        Dim iloop, iloop2, ln1, carry, lodd, itest, iprint, ierr As Integer
         Dim accumst, xnstr As String
         Dim icycle, iupd, ix As Integer
         Dim h0 As Integer
@@ -1001,16 +1001,16 @@ page1:
                         If iloop >= ln_pp Then Mod_Simple_Int_array(accum, iloop, n_pp, ln_pp, accum, iloop)
                     Else
                         aa2 = aa2 + 1
-                        lxval2 = 0
+                        carry = 0
                         For i = 1 To iloop
-                            accum(i) = lxval2 + accum(i) * 2
-                            lxval2 = 0
+                            accum(i) = carry + accum(i) * 2
+                            carry = 0
                             If accum(i) >= pow Then
                                 accum(i) = accum(i) - pow
-                                lxval2 = 1
+                                carry = 1
                             End If
                         Next i
-                        If lxval2 = 1 Then
+                        If carry = 1 Then
                             iloop = iloop + 1
                             accum(iloop) = 1
                         End If
@@ -1083,7 +1083,7 @@ page1:
         Dim accum(ardim) As Int64
         Dim xna(ardim) As Int64
         Dim n1(ardim) As Int64
-        Dim iloop, iloop2, ln1, lxval2, lodd, itest, iprint, ierr As Integer
+        Dim iloop, iloop2, ln1, carry, lodd, itest, iprint, ierr As Integer
         Dim accumst, xnstr As String
         Dim icycle, iupd, ix As Integer
         Dim h0 As Integer
@@ -1135,16 +1135,16 @@ page1:
                         If iloop >= ln_pp Then Mod_Simple_Int_array(accum, iloop, n_pp, ln_pp, accum, iloop)
                     Else
                         aa2 = aa2 + 1
-                        lxval2 = 0
+                        carry = 0
                         For i = 1 To iloop
-                            accum(i) = lxval2 + accum(i) * 2
-                            lxval2 = 0
+                            accum(i) = carry + accum(i) * 2
+                            carry = 0
                             If accum(i) >= pow Then
                                 accum(i) = accum(i) - pow
-                                lxval2 = 1
+                                carry = 1
                             End If
                         Next i
-                        If lxval2 = 1 Then
+                        If carry = 1 Then
                             iloop = iloop + 1
                             accum(iloop) = 1
                         End If
