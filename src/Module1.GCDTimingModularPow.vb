@@ -228,7 +228,7 @@ next_km:
 
 
     ''' <summary>
-    ''' Same steps as GCD_Int_array_Tests' general counterpart, using Int64 digit arrays.
+    ''' Same steps as GCD_array_Tests, using Int64 digit arrays.
     ''' </summary>
     Sub GCD_Int_array_Tests(ByVal a1() As Int64, ByVal la1 As Integer, ByVal b1() As Int64, ByVal lb1 As Integer, ByVal res() As Int64, ByRef lres As Integer, ByRef lc As Integer, ByRef ierr As Integer)
         Dim a, b As Object
