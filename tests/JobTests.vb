@@ -17,14 +17,17 @@ Public Class JobTests
                                    Optional loops As String = "1000") As Form1
         Dim f As Form1 = Global.WindowsApplication1.My.MyProject.Forms.Form1
         f.Show()
-        ' A worker ends with the run, but is free again only once its completion has been posted
-        ' back, here through xunit's context rather than the message loop the program runs in.
+        ' A worker ends with the run, but is free again only once its completion has run in the
+        ' context that RunWorkerAsync found. A plain one, set once both forms are made (a control
+        ' made later puts WinForms' own back), runs it on the thread pool, whatever thread the
+        ' next test is on.
         Dim waited As Integer = 0
         Do While (Monitor.BackgroundWorker1.IsBusy Or Monitor.BackgroundWorker2.IsBusy Or Monitor.BackgroundWorker3.IsBusy) And waited < 10000
             Application.DoEvents()
             Threading.Thread.Sleep(1)
             waited = waited + 1
         Loop
+        Threading.SynchronizationContext.SetSynchronizationContext(New Threading.SynchronizationContext())
         f.Tpm1.Text = pm1
         f.Tpm2.Text = pm2
         f.Ttestpriem.Text = prime
